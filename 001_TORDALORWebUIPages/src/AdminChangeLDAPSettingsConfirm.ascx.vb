@@ -29,7 +29,7 @@ Partial Class UI_PageModules_Admin_AdminChangeLDAPSettingsConfirm
                     strNewBaseDN = CType(Session(Resources.Resource.SessionNewLDAPBaseDN), String)
                     intNewAuthenMethod = CType(Session(Resources.Resource.SessionNewLDAPAuthenMethod), Integer)
                     Dim objCurSysSettingInfo As TORDALOR.Web.Components.BU.SysSetting.SysSettingInfo
-                    objCurSysSettingInfo = BU.SysSetting.SysSettingOperator.GetCurrentSysSetting(Session.SessionID)
+                    objCurSysSettingInfo = Components.BU.SysSetting.SysSettingOperator.GetCurrentSysSetting(Session.SessionID)
                     Dim strCurLDAPHostname As String = objCurSysSettingInfo.LDAPServerHostname.ToString
                     Dim intCurPortNumber As Integer = objCurSysSettingInfo.LDAPServerPortNumber
                     Dim intCurProtocolVersion As Integer
@@ -115,7 +115,7 @@ Partial Class UI_PageModules_Admin_AdminChangeLDAPSettingsConfirm
 
     'Event raised when user click "Yes" button
     Protected Sub btnYes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnYes.Click
-        Dim objTraceOperator As New BU.TraceManagement.TraceOperator
+        Dim objTraceOperator As New Components.BU.TraceManagement.TraceOperator
 
         ' Every redirect passes False, so no ThreadAbortException reaches the Catch below and
         ' turns a successful save into an NG result.
@@ -133,13 +133,13 @@ Partial Class UI_PageModules_Admin_AdminChangeLDAPSettingsConfirm
 
             ' The new settings are saved only after a connection with them succeeds. The test uses
             ' empty credentials.
-            If BU.LDAPManagement.LDAPOperator.LDAPAuthentication(1, strNewHostname, intNewPortNumber, "", "", strNewBaseDN, intNewAuthenMethod, intNewProtocolVersion) Then
+            If Components.BU.LDAPManagement.LDAPOperator.LDAPAuthentication(1, strNewHostname, intNewPortNumber, "", "", strNewBaseDN, intNewAuthenMethod, intNewProtocolVersion) Then
                 ' When the update returns False, nothing is logged and no redirect is issued, so
                 ' this page renders again.
-                If BU.SysSetting.SysSettingOperator.UpdateLDAPSetting(strNewHostname, intNewPortNumber, intNewProtocolVersion, strNewBaseDN, intNewAuthenMethod, Session.SessionID.ToString) Then
+                If Components.BU.SysSetting.SysSettingOperator.UpdateLDAPSetting(strNewHostname, intNewPortNumber, intNewProtocolVersion, strNewBaseDN, intNewAuthenMethod, Session.SessionID.ToString) Then
                     ' Event id 5209 matches the EventLogMessage5209 resource. The entry records
                     ' every new value in plain text.
-                    BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, CType(1, String), "Update LDAP Settings. New Hostname: " & strNewHostname & ". New Port number: " & intNewPortNumber & ". New Protocol Version:" & intNewProtocolVersion & ". New Base DN: " & strNewBaseDN & ". New Authentication Method: " & intNewAuthenMethod, "btnYes_Click()", EventLogEntryType.Information, 5209)
+                    Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, CType(1, String), "Update LDAP Settings. New Hostname: " & strNewHostname & ". New Port number: " & intNewPortNumber & ". New Protocol Version:" & intNewProtocolVersion & ". New Base DN: " & strNewBaseDN & ". New Authentication Method: " & intNewAuthenMethod, "btnYes_Click()", EventLogEntryType.Information, 5209)
                     'Update successfully, redirect with the successful connection flag.
                     Response.Redirect("default.aspx?pid=662" & "&Connection=G", False)
                 End If

@@ -296,7 +296,7 @@ Public Class AdminSetENVConfirm
                 Response.Redirect("default.aspx?pid=1", False)
             End If
         Catch ex As Exception
-            Dim objComm As New Common.Common
+            Dim objComm As New Components.BU.Common.Common
             ' The user sees only the generic message. The exception text goes to the event log.
             lblMsg.Text = objComm.ErrorException
             objTrace.InException = True
@@ -308,8 +308,8 @@ Public Class AdminSetENVConfirm
 
     Private Sub btnHai_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHai.Click
         Dim objSysSetting As New SysSettingOperator
-        Dim objComm As New Common.Common
-        Dim objFormatDateTime As New Common.FormatDateTime
+        Dim objComm As New Components.BU.Common.Common
+        Dim objFormatDateTime As New Components.BU.Common.FormatDateTime
         Dim objTrace As New TraceOperator
         Dim objSysSettingBe As New SysSettingInfo
         Dim blnIsUpdateLimitation As Boolean = True
@@ -424,7 +424,7 @@ Public Class AdminSetENVConfirm
 
 
         Catch ex As Exception
-            Dim objcommon As New Common.Common
+            Dim objcommon As New Components.BU.Common.Common
             lblMsg.Text = objcommon.ErrorException
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)

@@ -157,7 +157,7 @@ Partial Public Class DisplayPrintStateList
         Dim dgCol As DataGridColumn
         Dim intSortCol As Integer
         Try
-            Dim objJobOperator As New BU.JobManagement.JobOperator
+            Dim objJobOperator As New Components.BU.JobManagement.JobOperator
             Dim objSPSDB2Provider As New DataAccess.SPSDB2Provider
             Dim ds As New DataSet
             Dim strSessionFromDate As String = Resources.Resource.SessionFromDate
@@ -170,8 +170,8 @@ Partial Public Class DisplayPrintStateList
             Dim strSessionSerialNoName As String = Resources.Resource.SessionSerialNoName
             Dim intPageSize As Integer = 10
             Dim i As Integer = 0
-            Dim fdObj As New BU.Common.FormatDateTime
-            Dim objCommon As New BU.Common.Common
+            Dim fdObj As New Components.BU.Common.FormatDateTime
+            Dim objCommon As New Components.BU.Common.Common
             Dim strUnknownEventMsg As String = ""
             Dim strErrorEventMsg As String = ""
             Dim objColor As Color = Color.FromArgb(250, 197, 37)
@@ -316,7 +316,7 @@ Partial Public Class DisplayPrintStateList
             Next
         Catch ex As Exception
             ' The failure is reported on screen, in the trace and in the event log under ID 5004.
-            Dim objErrCommon As New BU.Common.Common
+            Dim objErrCommon As New Components.BU.Common.Common
             lblMsg.Text = objErrCommon.ErrorException()
             'If events related to databases, write log
             objTraceOperator.InException = True
