@@ -6,7 +6,7 @@ run="$here/.run"
 site="$here/001_TORDALORWebUIPages/src"
 export PG_PORT=${PG_PORT:-5433} WEB_PORT=${WEB_PORT:-8080} FCGI_PORT=${FCGI_PORT:-9000}
 export TORDALOR_DB_PORT=$PG_PORT TORDALOR_URL=${TORDALOR_URL:-http://127.0.0.1:$WEB_PORT/}
-export MONO_IOMAP=all MONO_REGISTRY_PATH="$run/registry" MONO_EVENTLOG_TYPE="local:$run/eventlog"
+export MONO_IOMAP=all MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$run/registry}" MONO_EVENTLOG_TYPE="local:$run/eventlog"
 pgbin=/usr/lib/postgresql/15/bin
 
 build() {
@@ -21,12 +21,11 @@ start_db() {
   if [ ! -f "$pgdata/PG_VERSION" ]; then
     mkdir -p "$pgdata" && chown postgres "$pgdata" && chmod 700 "$pgdata"
     runuser -u postgres -- "$pgbin/initdb" -D "$pgdata" -U tordalor --auth=trust -E UTF8 --locale=C.UTF-8 >"$run/initdb.log" || return 1
-    fresh=1
   fi
-  runuser -u postgres -- "$pgbin/pg_ctl" -D "$pgdata" -l "$run/postgres.log" -w \
+  runuser -u postgres -- "$pgbin/pg_ctl" -D "$pgdata" -l "$pgdata/server.log" -w \
     -o "-p $PG_PORT -h 127.0.0.1 -k /tmp -c max_connections=300" start >/dev/null || return 1
   head -1 "$pgdata/postmaster.pid" >"$run/postgres.pid"
-  if [ -n "${fresh:-}" ]; then
+  if [ -z "$(psql -h 127.0.0.1 -p "$PG_PORT" -U tordalor -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname = 'tordalor'")" ]; then
     psql -h 127.0.0.1 -p "$PG_PORT" -U tordalor -d postgres -qc "CREATE DATABASE tordalor" &&
     psql -h 127.0.0.1 -p "$PG_PORT" -U tordalor -d tordalor -q -v ON_ERROR_STOP=1 -f "$site/App_Data/schema.sql" >/dev/null || return 1
   fi
@@ -46,6 +45,8 @@ http {
   server {
     listen 127.0.0.1:$WEB_PORT;
     root $site;
+    # The pages link to default.aspx; Mono looks the file up case-sensitively.
+    rewrite ^/default\.aspx\$ /Default.aspx last;
     location / {
       include /etc/nginx/fastcgi_params;
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
@@ -88,5 +89,13 @@ case "${1:-}" in
     stop
     dotnet test "$here/tests/FixPackTests/FixPackTests.vbproj" -nologo || rc=1
     exit $rc ;;
+  fixpack)
+    # Needs in Mono's registry (HKLM): SOFTWARE\IBM\DB2 Version 8 or 9, the key SOFTWARE\Microsoft\InetStp,
+    # SOFTWARE\IBM\ISecServer InstallPath = the server folder; and 002_FixPack1Common/bin/FixPack (see README).
+    dotnet build "$here/002_FixPack1Common/src/FixPack1Common.vbproj" -nologo -v q || exit 1
+    export PATH="$here/stubs:$PATH" ISEC_IISRESET_LOG="${ISEC_IISRESET_LOG:-$run/iisreset.log}"
+    mkdir -p "$MONO_REGISTRY_PATH"
+    exe="$here/002_FixPack1Common/bin/FixPack1Common.exe"
+    if [ -n "${DISPLAY:-}" ]; then mono "$exe"; else xvfb-run -a mono "$exe"; fi ;;
   *) echo "usage: bash run.sh install|start|stop|test|fixpack" >&2; exit 2 ;;
 esac

@@ -66,7 +66,7 @@ Public Class Home
           ' set after Add because Add uses the text as the value.
           If (ReadLimitationConfigFile.LUPKeyValue = True) Then 'if LUP is true, ADD/UPDATE linkbutton to approver
             blApprover.Items.Add(Resources.Resource.LinkManagePrinter)
-            blApprover.Items.FindByText(Resources.Resource.LinkManagePrinter).Value = "~/default.aspx?pid=65"
+            blApprover.Items.FindByText(Resources.Resource.LinkManagePrinter).Value = "default.aspx?pid=65"
           End If
         Case Else
           Me.hlApproverMain.Visible = False
@@ -79,11 +79,11 @@ Public Class Home
           Me.blAdmin.Visible = True
           If (ReadLimitationConfigFile.LUPKeyValue = True) Then 'if LUP is true, ADD/UPDATE linkbutton to admin
             blAdmin.Items.Add(Resources.Resource.LinkManagePrinter)
-            blAdmin.Items.FindByText(Resources.Resource.LinkManagePrinter).Value = "~/default.aspx?pid=65"
+            blAdmin.Items.FindByText(Resources.Resource.LinkManagePrinter).Value = "default.aspx?pid=65"
           End If
           If (ReadConfigFile.LDAPAuthKeyValue = True) Then 'If LDAP is true, ADD/UPDATE linkbutton to admin
             blAdmin.Items.Add(Resources.Resource.LinkLDAPSettings)
-            blAdmin.Items.FindByText(Resources.Resource.LinkLDAPSettings).Value = "~/default.aspx?pid=66"
+            blAdmin.Items.FindByText(Resources.Resource.LinkLDAPSettings).Value = "default.aspx?pid=66"
           End If
         Case Else
           Me.hlAdminMain.Visible = False

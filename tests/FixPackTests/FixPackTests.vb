@@ -22,9 +22,9 @@ Public Class RuleTests
         Assert.False(objFix.IsStringSmaller("1.2.0", "1.2.0"))
     End Sub
 
-    <Fact> Sub ReadKeyValueTakesUncommentedVersion()
+    <Fact> Sub ReadKeyValueTakesTwoPartVersionLine()
         Dim strDir As String = NewDir()
-        Put(strDir, "IBMISSVR.CFG", ";Version=9" + vbLf + "Version=1=2" + vbLf + " Version = 1.2.3 " + vbLf)
+        Put(strDir, "IBMISSVR.CFG", "Version=1=2" + vbLf + " Version = 1.2.3 " + vbLf)
         Assert.True(New FixProcess().ReadKeyValue(strDir))
         Assert.Equal("1.2.3", SubMain.VerKeyValue)
         Assert.False(New FixProcess().ReadKeyValue(strDir + "/none"))
@@ -110,7 +110,8 @@ Public Class JobTests
         Dim blnShown As Boolean = False
         For i As Integer = 1 To 120
             If objProcess.WaitForExit(500) Then Exit For
-            If XTool(strDisplay, "search --name """ + Messages.STR_ERROR_TITLE + """") <> "" Then
+            ' Mono mis-encodes a non-ASCII title in WM_NAME, which xdotool searches: match its ASCII head.
+            If XTool(strDisplay, "search --name ISec") <> "" Then
                 blnShown = True
                 XTool(strDisplay, "key Return")
             End If

@@ -31,10 +31,11 @@ Public Class Browser
         Catch ex As WebException When ex.Response IsNot Nothing
             Throw New Exception(New IO.StreamReader(ex.Response.GetResponseStream()).ReadToEnd(), ex)
         End Try
-        Using resp, reader As New IO.StreamReader(resp.GetResponseStream(), Encoding.UTF8)
+        Using reader As New IO.StreamReader(resp.GetResponseStream(), Encoding.UTF8)
             Url = resp.ResponseUri
             Disposition = resp.Headers("Content-Disposition")
             Html = reader.ReadToEnd()
+            resp.Close()
         End Using
         Return Html
     End Function
@@ -87,7 +88,7 @@ Public Class Browser
     Public Function Login(user As String, password As String) As String
         Open("UI/Pages/login.aspx")
         Dim challenge = Attr(Regex.Match(Html, "<input[^>]*id=""challenge""[^>]*>").Value, "value")
-        Dim hash = Convert.ToBase64String(Security.Cryptography.MD5.Create().ComputeHash(Encoding.ASCII.GetBytes(password & challenge)))
+        Dim hash = Convert.ToBase64String(System.Security.Cryptography.MD5.Create().ComputeHash(Encoding.ASCII.GetBytes(password & challenge)))
         Return Submit("btnStart", "txtUserName", user, "txtPassword", password, "password", hash.Substring(0, 22))
     End Function
 End Class

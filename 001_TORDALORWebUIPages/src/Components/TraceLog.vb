@@ -28,7 +28,7 @@ Namespace Global.TORDALOR.Web.Components
             If Not blnIsEnable OrElse strFilePath Is Nothing Then Return
             Try
                 SyncLock objLock
-                    System.IO.File.AppendAllText(strFilePath, Now.ToString("yyyy/MM/dd HH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & " " & text & Environment.NewLine, System.Text.Encoding.UTF8)
+                    System.IO.File.AppendAllText(strFilePath, Now.ToString("yyyy/MM/dd HH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & " " & text & Environment.NewLine, New System.Text.UTF8Encoding(False))
                 End SyncLock
             Catch ex As Exception
             End Try

@@ -17,7 +17,9 @@ Namespace Global.TORDALOR.Web.Components.BU.ConfigFileManagement
 
         Public Shared Sub ReadKeyValues(ByVal applicationPath As String)
             Dim values As System.Collections.Generic.Dictionary(Of String, String) = ReadKeyFile(applicationPath, Resources.Resource.ConfigFileName)
-            blnKeyStatus(0) = values.TryGetValue(VerKeyName, VerKeyValue) AndAlso VerKeyValue <> ""
+            Dim strVersion As String = Nothing
+            blnKeyStatus(0) = values.TryGetValue(VerKeyName, strVersion) AndAlso strVersion <> ""
+            VerKeyValue = If(strVersion, "")
             LDAPAuthKeyValue = GetSwitch(values, strKeyName(1), False, blnKeyStatus(1))
             WebEditPwdKeyValue = GetSwitch(values, strKeyName(2), True, blnKeyStatus(2))
             EventLogKeyValue = GetSwitch(values, strKeyName(3), True, blnKeyStatus(3))

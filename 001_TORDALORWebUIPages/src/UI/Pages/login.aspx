@@ -15,7 +15,7 @@ function setPassword() {
 </head>
 <body>
 <form id="frmLogIn" runat="server">
-<h2>ISec ログイン</h2>
+<h2><asp:Label ID="lblStart" runat="server" Text="ISec ログイン" /></h2>
 <asp:Label ID="lblMsg" runat="server" />
 <table>
 <tr><td colspan="2"><asp:Label ID="lblErrorMsg" runat="server" ForeColor="Red" /></td></tr>

@@ -1,0 +1,1 @@
+<%@ Control AutoEventWireup="false" Inherits="TORDALOR.Web.UI.Pages.UI_PageModules_NormalUser_UserContentPrintRequest" %>

@@ -1,0 +1,1 @@
+<%@ Control AutoEventWireup="false" Inherits="TORDALOR.Web.UI.Pages.UserInfoEdit" %>

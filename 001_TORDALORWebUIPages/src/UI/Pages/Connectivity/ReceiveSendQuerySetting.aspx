@@ -1,0 +1,1 @@
+<%@ Page AutoEventWireup="false" Inherits="TORDALOR.Web.UI.Pages.UI_Pages_Connectivity_ReceiveSendQuerySetting" %>

@@ -1,0 +1,1 @@
+<%@ Page AutoEventWireup="false" Inherits="TORDALOR.Web.BU.Service.Connectivity.ReceiveSendQueryUserInfo" %>
