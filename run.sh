@@ -2,7 +2,7 @@
 # The project's commands: install | start | stop | test | fixpack. See README.md.
 set -uo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
-run="$here/.run"
+run="${RUN_DIR:-$here/.run}"
 site="$here/001_TORDALORWebUIPages/src"
 export PG_PORT=${PG_PORT:-5433} WEB_PORT=${WEB_PORT:-8080} FCGI_PORT=${FCGI_PORT:-9000}
 export TORDALOR_DB_PORT=$PG_PORT TORDALOR_URL=${TORDALOR_URL:-http://127.0.0.1:$WEB_PORT/}

@@ -4,7 +4,7 @@ Imports TORDALOR.Web.Components.BU
 Imports System.Environment
 Imports System.Web.UI
 
-Partial Class UI_PageModules_Admin_AdminChangeLDAPSettingsTop
+Partial Public Class UI_PageModules_Admin_AdminChangeLDAPSettingsTop
     Inherits System.Web.UI.UserControl
 
 #Region " Web Form Designer Generated Code "

@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 #End Region
 
 #Region " Class Definition "
-Partial Class AdminChangeUserInfoComp
+Partial Public Class AdminChangeUserInfoComp
     Inherits System.Web.UI.UserControl
 
     Protected ReadOnly Property Profile() As System.Web.Profile.DefaultProfile

@@ -6,7 +6,7 @@ Imports System.Data.SqlClient
 #End Region
 
 #Region " Class Definition "
-Partial Class AdminUserInfoEdit
+Partial Public Class AdminUserInfoEdit
     Inherits System.Web.UI.UserControl
 
     Protected ReadOnly Property Profile() As System.Web.Profile.DefaultProfile

@@ -1,4 +1,4 @@
-Partial Class UI_Pages_Connectivity_ReceiveSendQuerySetting
+Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
     Inherits System.Web.UI.Page
 
 #Region "GENERAL VARIABLES"

@@ -18,4 +18,16 @@ Public Class ShellTests
         Assert.Contains("login.aspx", b.Url.ToString())
         Assert.Contains("ERROR04", b.Html)
     End Sub
+
+    <Fact>
+    Public Sub LimitationWithoutTrialFileSendsDefaultToTheErrorPage()
+        SiteConfig.Configure("LOP=ON")
+        Try
+            Dim b As New Browser
+            b.Login("isecadmin", "admin123")
+            Assert.Contains("UI/Pages/ErrorPage.aspx", b.Url.ToString())
+        Finally
+            SiteConfig.Configure("LOP=OFF")
+        End Try
+    End Sub
 End Class

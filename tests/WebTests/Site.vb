@@ -109,3 +109,29 @@ Public Module Db
         End Using
     End Function
 End Module
+
+''' <summary>The site's switches: its two CFG files, read when the application starts, and its run mode in the registry.</summary>
+Public Module SiteConfig
+    Public ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../001_TORDALORWebUIPages/src"))
+
+    ''' <summary>Sets KEY=VALUE lines in IBMISSVR.CFG / IBMISLIS.CFG, then restarts the application so that it reads them.</summary>
+    Public Sub Configure(ParamArray settings() As String)
+        For Each file In {"IBMISSVR.CFG", "IBMISLIS.CFG"}
+            Dim path = IO.Path.Combine(Root, file), text = IO.File.ReadAllText(path)
+            For Each setting In settings
+                text = Regex.Replace(text, "(?m)^" & setting.Split("="c)(0) & "=[^\r\n]*", setting)
+            Next
+            IO.File.WriteAllText(path, text)
+        Next
+        IO.File.SetLastWriteTimeUtc(IO.Path.Combine(Root, "web.config"), DateTime.UtcNow)
+        Threading.Thread.Sleep(3000)
+        Call New Browser().Open("UI/Pages/login.aspx")
+    End Sub
+
+    ''' <summary>Writes the run mode as the site keeps it (Mono's registry, MONO_REGISTRY_PATH).</summary>
+    Public Sub SetRunMode(mode As Integer)
+        Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ISec\Server")
+            key.SetValue("RunMode", mode)
+        End Using
+    End Sub
+End Module
