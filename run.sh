@@ -66,6 +66,11 @@ EOF
   echo "the site did not answer; see $run/fastcgi.log" >&2; return 1
 }
 
+start() {
+  mkdir -p "$run/registry" "$run/eventlog"
+  build && start_db && start_web && echo "Site: ${TORDALOR_URL}UI/Pages/login.aspx"
+}
+
 stop() {
   for p in nginx fastcgi postgres; do
     [ -f "$run/$p.pid" ] && kill "$(cat "$run/$p.pid")" 2>/dev/null
@@ -79,12 +84,10 @@ case "${1:-}" in
     apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y \
       mono-complete mono-fastcgi-server4 nginx-light postgresql slapd ldap-utils xvfb xdotool curl &&
       (cd "$here" && npm install --no-audit --no-fund) ;;
-  start)
-    mkdir -p "$run/registry" "$run/eventlog"
-    build && start_db && start_web && echo "Site: ${TORDALOR_URL}UI/Pages/login.aspx" ;;
+  start) start ;;
   stop) stop ;;
   test)
-    "$0" start || { stop; exit 1; }
+    start || { stop; exit 1; }
     dotnet test "$here/tests/WebTests/WebTests.vbproj" -nologo; rc=$?
     stop
     dotnet test "$here/tests/FixPackTests/FixPackTests.vbproj" -nologo || rc=1

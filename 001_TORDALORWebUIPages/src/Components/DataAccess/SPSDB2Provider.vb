@@ -163,6 +163,9 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
             response.ContentType = "text/csv"
             response.AddHeader("Content-Disposition", "attachment; filename=" & fileName)
             response.Write(sb.ToString())
+            ' Mono's End does not always abort the page; the suppressed rest keeps the page out of the file.
+            response.Flush()
+            response.SuppressContent = True
             response.End()
             Return True
         End Function

@@ -11,16 +11,14 @@
 <tr><td colspan="2"><asp:Label ID="lblF1" runat="server" Font-Bold="true" Text="印刷枚数のリセット" /></td></tr>
 <tr><td colspan="2"><asp:CheckBox ID="chkBoxLimitationEnabled" runat="server" Text="定期的にリセットする" /></td></tr>
 <tr><td colspan="2"><asp:Label ID="lblF2" runat="server" Text="次回のリセット日時: " /></td></tr>
-<tr><td colspan="2"><asp:Label ID="lblL2" runat="server" Text="リセットの周期" />
-<%-- Hidden first member: Mono 6.8 RadioButton event validation fails (HTTP 500) when a group posts no value. --%>
-<asp:RadioButton runat="server" GroupName="LOPType" Checked="true" style="display:none" /></td></tr>
+<tr><td colspan="2"><asp:Label ID="lblL2" runat="server" Text="リセットの周期" /></td></tr>
 <tr><td><asp:RadioButton ID="LOPType1" runat="server" GroupName="LOPType" Text="日単位" /></td>
 <td><asp:TextBox ID="Interval1" runat="server" Columns="4" MaxLength="3" /> 日ごと</td></tr>
 <tr><td><asp:RadioButton ID="LOPType2" runat="server" GroupName="LOPType" Text="週単位" /></td>
 <td><asp:TextBox ID="Interval2" runat="server" Columns="4" MaxLength="3" /> 週間ごとの <asp:DropDownList ID="ddlDayOfWeek" runat="server" /></td></tr>
 <tr><td><asp:RadioButton ID="LOPType3" runat="server" GroupName="LOPType" Text="月単位" /></td>
 <td><asp:TextBox ID="Interval3" runat="server" Columns="4" MaxLength="3" /> か月ごとの
-<asp:RadioButton ID="LOPType31" runat="server" GroupName="LOPTypeMonth" Checked="true" /> <asp:DropDownList ID="ddlDayInMonth" runat="server" /> 日
+<asp:RadioButton ID="LOPType31" runat="server" GroupName="LOPTypeMonth" /> <asp:DropDownList ID="ddlDayInMonth" runat="server" /> 日
 <asp:RadioButton ID="LOPType32" runat="server" GroupName="LOPTypeMonth" Text="月末" /></td></tr>
 <tr><td><asp:RadioButton ID="LOPType5" runat="server" GroupName="LOPType" Text="年単位" /></td>
 <td><asp:TextBox ID="Interval4" runat="server" Columns="4" MaxLength="3" /> 年ごとの <asp:DropDownList ID="ddlMonth" runat="server" /> 月 <asp:DropDownList ID="ddlDate" runat="server" /> 日</td></tr>
