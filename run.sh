@@ -88,9 +88,12 @@ case "${1:-}" in
   stop) stop ;;
   test)
     start || { stop; exit 1; }
-    dotnet test "$here/tests/WebTests/WebTests.vbproj" -nologo; rc=$?
+    out="$run/test.log"
+    dotnet test "$here/tests/WebTests/WebTests.vbproj" -nologo | tee "$out"; rc=$?
     stop
-    dotnet test "$here/tests/FixPackTests/FixPackTests.vbproj" -nologo || rc=1
+    dotnet test "$here/tests/FixPackTests/FixPackTests.vbproj" -nologo | tee -a "$out" || rc=1
+    count() { grep -oE "$1: +[0-9]+" "$out" | awk '{ s += $2 } END { print s + 0 }'; }
+    echo "$(count Passed) passed, $(count Failed) failed"
     exit $rc ;;
   fixpack)
     # Needs in Mono's registry (HKLM): SOFTWARE\IBM\DB2 Version 8 or 9, the key SOFTWARE\Microsoft\InetStp,
