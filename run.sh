@@ -56,7 +56,8 @@ http {
   }
 }
 EOF
-  nohup fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:"$FCGI_PORT" >"$run/fastcgi.log" 2>&1 &
+  mkdir -p "$run/tmp"   # the pages' compile folder, apart from other instances'
+  TMPDIR="$run/tmp" nohup fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:"$FCGI_PORT" >"$run/fastcgi.log" 2>&1 &
   echo $! >"$run/fastcgi.pid"
   nginx -c "$run/nginx.conf" -p "$run" || return 1
   for _ in $(seq 1 120); do

@@ -245,7 +245,7 @@ Public Class ChangeUserInfoTop
             objTrace.AddVariable("strSelectedSerialNo", strSelectedSerialNo)
             objTrace.AddVariable("Session(OldPass)", "***")
 
-            Dim pwd As String = txtPwd.Text
+            Dim pwd As String = If(ReadConfigFile.WebEditPwdKeyValue, txtPwd.Text, Session(strPwdKey)) ' editing off: the row is hidden, keep the password
 
             If Session(strPwdKey) <> pwd Or CompareLimitationSettings() Then
                 'update password

@@ -303,7 +303,6 @@ Partial Public Class login
                     Server.ClearError()
                     Response.Clear()
                     Response.Redirect("~/default.aspx?pid=1", False)
-                    Response.End()
                 Else
                     ' UserID or Password are incorrect
                     lblErrorMsg.Text = Resources.Resource.ERROR09

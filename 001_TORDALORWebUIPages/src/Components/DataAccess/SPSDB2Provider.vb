@@ -145,7 +145,7 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
             Return CLng(JobList(kind, who, fromDate, toDate, eventIDs, sortBy, sortAD, searchWords, sessionID, 0, True).Tables(0).Rows(0)(0))
         End Function
 
-        ''' <summary>Sends the job rows to the browser as a CSV download and ends the response; False when there is no row.</summary>
+        ''' <summary>Sends the job rows to the browser as a CSV download and completes the request; False when there is no row.</summary>
         Private Shared Function JobCSV(ByVal withHeadings As Boolean, ByVal fileName As String, ByVal kind As Integer, ByVal who As String, ByVal fromDate As String, ByVal toDate As String, ByVal eventIDs As Integer(), ByVal sortBy As Char, ByVal sortAD As Char, ByVal searchWords As String, ByVal sessionID As String) As Boolean
             Dim dt As DataTable = JobList(kind, who, fromDate, toDate, eventIDs, sortBy, sortAD, searchWords, sessionID, 0, False).Tables(0)
             If dt.Rows.Count = 0 Then Return False
@@ -163,10 +163,11 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
             response.ContentType = "text/csv"
             response.AddHeader("Content-Disposition", "attachment; filename=" & fileName)
             response.Write(sb.ToString())
-            ' Mono's End does not always abort the page; the suppressed rest keeps the page out of the file.
+            ' No End(): its ThreadAbortException would reach the caller's Catch (ERROR07, trace exception). The page
+            ' rendered after this is suppressed, so the file holds the rows only.
             response.Flush()
             response.SuppressContent = True
-            response.End()
+            System.Web.HttpContext.Current.ApplicationInstance.CompleteRequest()
             Return True
         End Function
 
