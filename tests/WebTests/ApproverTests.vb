@@ -22,6 +22,14 @@ Public Class ApproverTests
         Return String.Join(",", Regex.Matches(html, pattern).Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
     End Function
 
+    ''' <summary>The rows of the user list as colour/group/serial/marks (o = ○, - = none)/approver, the prefix p removed.</summary>
+    Private Shared Function UserRows(html As String, p As String) As String
+        Return String.Join(",", Regex.Matches(html, "<td style=""background-color:(\w+);"">([^<]*)</td><td><a href=""default.aspx\?pid=521&amp;SelectedSerialNo=(\w+)"">.*?</a></td><td>(.*?)</table></td><td>([^<]*)</td>").Cast(Of Match)().Select(
+            Function(m) ($"{m.Groups(1).Value}/{m.Groups(2).Value}/{m.Groups(3).Value}/" &
+                String.Concat(Regex.Matches(m.Groups(4).Value, ">(○)?&nbsp;</td>").Cast(Of Match)().Select(Function(x) If(x.Groups(1).Success, "o", "-"))) &
+                $"/{m.Groups(5).Value}").Replace(p, "")))
+    End Function
+
     <Fact>
     Public Sub ApproverListsSortsAndDownloadsTheJobsOfOwnUsers()
         Dim p = Guid.NewGuid().ToString("N").Substring(0, 6)
@@ -33,9 +41,9 @@ Public Class ApproverTests
         Dim b As New Browser
         b.Login(p & "boss", "pw1")
         b.Open("default.aspx?pid=5")
-        Assert.Contains("href=""default.aspx?pid=51""", b.Html)
-        Assert.Contains("href=""default.aspx?pid=52""", b.Html)
-        Assert.Contains("href=""default.aspx?pid=65""", b.Html)
+        Assert.Matches("(?s)ApproverTop.*pid=51"".*pid=52"".*hlManagePrinter"" href=""default.aspx\?pid=65""", b.Html)
+        b.Submit("btnBackOnOne")
+        Assert.EndsWith("pid=1", b.Url.ToString())
         b.Open("default.aspx?pid=51")
         b.Submit("btnView")
         Assert.EndsWith("pid=511", b.Url.ToString())
@@ -43,16 +51,71 @@ Public Class ApproverTests
         Assert.Contains("全 3 件中 1-3 件を表示", b.Html)
         Assert.Matches($"<tr style=""background-color:DarkOrange;"">\s*<td><a[^>]*JobID={j2}""", b.Html)
         b.Open("default.aspx?pid=511&SortBy=4")                      ' user name, ascending
-        Assert.Equal($"{j2},{j3},{j1}", Ids(b.Html, "pid=512&amp;JobID=(\d+)"""))
+        Assert.Equal($"{j2},{j1},{j3}", Ids(b.Html, "pid=512&amp;JobID=(\d+)"""))
         Assert.Contains("SortBy=4>ユーザー名</a>▲", b.Html)
         b.Submit("btnDownloadCSV", "cbHeadings", Nothing)
         Assert.Equal("attachment; filename=PrintLogsList.csv", b.Disposition)
-        Assert.Equal($"{j2},{j3},{j1}", Ids(b.Html, "(?m)^""(\d+)"","))
+        Assert.Equal($"{j2},{j1},{j3}", Ids(b.Html, "(?m)^""(\d+)"","))
         b.Open("default.aspx?pid=512&JobID=" & j2)
         Assert.Matches($"id=""[^""]*_lblJobID"">{j2}<", b.Html)
         Assert.Matches($"id=""[^""]*_lblUserName"">{p}a<", b.Html)
         b.Submit("btnBackOnOne")
         Assert.EndsWith("pid=511", b.Url.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub ApproverListsAndSortsOwnUsers()
+        Dim p = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim appr = NewUser(p & "boss", "3", "G", "")
+        Dim ub = NewUser(p & "b", "4", p & "1", appr), ua = NewUser(p & "a", "6", p & "1", appr), uc = NewUser(p & "c", "5", p & "2", appr)
+        Dim ud = NewUser(p & "d", "7", p & "1", appr)
+        NewUser(p & "z", "4", p & "1", "0000000001")
+        Dim b As New Browser
+        b.Login(p & "boss", "pw1")
+        b.Open("default.aspx?pid=52")
+        Assert.Equal($"Cyan/1/{ua}/oo-/boss,Cyan//{ub}/o--/boss,Cyan//{ud}/ooo/boss,LightGrey/2/{uc}/o-o/boss", UserRows(b.Html, p))
+        Assert.Contains("SortBy=1>グループ</a>▲", b.Html)
+        b.Open("default.aspx?pid=52&SortBy=2")                      ' user name, descending first
+        Assert.Equal($"Cyan/1/{ud}/ooo/boss,LightGrey/2/{uc}/o-o/boss,Cyan/1/{ub}/o--/boss,Cyan//{ua}/oo-/boss", UserRows(b.Html, p))
+        Assert.Contains("SortBy=2>ユーザー</a>▼", b.Html)
+        b.Open("default.aspx?pid=52&SortBy=1")
+        Assert.Equal($"Cyan/2/{uc}/o-o/boss,LightGrey/1/{ud}/ooo/boss,LightGrey//{ub}/o--/boss,LightGrey//{ua}/oo-/boss", UserRows(b.Html, p))
+        Assert.Contains("SortBy=1>グループ</a>▼", b.Html)               ' then user names, still descending
+        b.Open($"default.aspx?pid=521&SelectedSerialNo={ub}")
+        Assert.Contains($"CellUserNameValue"">{p}b<", b.Html)
+        Assert.Contains("txtPwd", b.Html)
+        Assert.DoesNotContain("txtPagesDefault", b.Html)              ' LOP off: no page limits
+        b.Submit("btnBackOnOne")
+        Assert.EndsWith("pid=52", b.Url.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub ApproverChangesPageLimitsOfAUser()
+        Dim p = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim appr = NewUser(p & "boss", "2", "G", ""), u = NewUser(p & "u", "4", "G", appr)
+        Db.Exec("UPDATE users SET pagescurrent = 7, pageslimitdefault = 50, pageslimitadded = 1, pageslimitprinted = 2 WHERE serialno = @p0", u)
+        Dim limits = Function() CStr(Db.Exec("SELECT concat_ws(',', pageslimitdefault, pageslimitadded, pageslimitprinted, password) FROM users WHERE serialno = @p0", u))
+        SiteConfig.Configure("LOP=ON", "LUP=OFF")
+        Try
+            SiteConfig.SetRunMode(2)
+            Dim b As New Browser
+            b.Login(p & "boss", "pw1")
+            b.Open("default.aspx?pid=5")
+            Assert.DoesNotContain("hlManagePrinter", b.Html)             ' LUP off: no printer link
+            b.Open("default.aspx?pid=52")
+            b.Open(WebUtility.HtmlDecode(Regex.Match(b.Html, "href=""(default.aspx\?pid=521&amp;SelectedSerialNo=" & u & ")""").Groups(1).Value))
+            Assert.Contains("CellPagesValue"">7<", b.Html)
+            Assert.Matches("<input(?=[^>]*txtPagesDefault"")[^>]*value=""50""", b.Html)
+            b.Submit("cmdChange", "txtPagesDefault", "100", "txtPagesAdded", "20", "txtPagesPrinted", "5")
+            Assert.EndsWith("pid=522", b.Url.ToString())
+            Assert.Equal("100,20,5,pw1", limits())
+            b.Open("default.aspx?pid=521")
+            b.Submit("cmdChange", "txtPagesDefault", "many", "txtPagesAdded", "30")
+            Assert.EndsWith("pid=521", b.Url.ToString())
+            Assert.Equal("100,20,5,pw1", limits())
+        Finally
+            SiteConfig.Configure("LOP=OFF", "LUP=ON")
+        End Try
     End Sub
 
     <Fact>

@@ -74,8 +74,8 @@ Public Class LdapTests
     <Fact>
     Public Sub UserSignsInThroughLdap()
         Dim old = Slapd.PointAt(ldap.Port)
-        SiteConfig.Configure("LDAPAuthentication=ON")
         Try
+            SiteConfig.Configure("LDAPAuthentication=ON")
             Dim b As New Browser
             b.Login(ldap.User, ldap.Password)                               ' right LDAP password, but not in the database
             Assert.Contains(Resources.Resource.ERROR04, b.Html)
@@ -90,9 +90,9 @@ Public Class LdapTests
             b.Login("isecadmin", "admin123")                                ' the built-in admin still signs in against the database
             Assert.Contains("default.aspx?pid=6", b.Html)
         Finally
-            SiteConfig.Configure("LDAPAuthentication=OFF")
             Slapd.Restore(old)
             Db.Exec("DELETE FROM users WHERE serialno = @p0", ldap.User)
+            SiteConfig.Configure("LDAPAuthentication=OFF")
         End Try
     End Sub
 

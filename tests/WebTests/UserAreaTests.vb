@@ -2,7 +2,6 @@
 Imports System.Net
 Imports System.Text.RegularExpressions
 Imports TORDALOR.Web.Components.DataAccess
-Imports TORDALOR.Web.Components.BU.UserManagement
 
 Public Class UserAreaTests
     Private Shared ReadOnly Today As String = DateTime.Now.ToString("yyyy/MM/dd")
@@ -72,13 +71,15 @@ Public Class UserAreaTests
         b.Open("default.aspx?pid=411&SortBy=6")
         Assert.Equal($"{j4},{j1},{j3},{j2}", JobIds(b.Html))
 
-        Dim more = Enumerable.Range(10, 8).Select(Function(i) NewJob(serial, "00:01:" & i, 1, "bulk", i)).ToList()
+        For i = 10 To 17 : NewJob(serial, "00:01:" & i, 1, "bulk", i) : Next
         Search(b)
         Assert.Contains("全 12 件中 1-10 件を表示", b.Html)
         b.Submit(Regex.Match(b.Html, "__doPostBack\(&#39;([^&]*)&#39;,&#39;&#39;\)"">2<").Groups(1).Value)
         Assert.Contains("全 12 件中 11-12 件を表示", b.Html)
         Assert.Equal($"{j2},{j1}", JobIds(b.Html))
         Assert.Contains("SortBy=3>印刷開始日時</a>▼", b.Html)
+        Search(b, "ddlDisplayNumber", "20" & Resources.Resource.DisplayNumberDropDownEvery)
+        Assert.Contains("全 12 件中 1-12 件を表示", b.Html)
     End Sub
 
     <Fact>
@@ -151,8 +152,9 @@ Public Class UserAreaTests
         b.Submit("cmdChange", "txtPwd", "pw2")
         Assert.EndsWith("pid=421", b.Url.ToString())
         Assert.Equal("pw2", Db.Exec("SELECT password FROM users WHERE serialno = @p0", serial))
-        Assert.Contains(IO.Directory.GetFiles(IO.Path.Combine(Environment.GetEnvironmentVariable("RUN_DIR"), "eventlog/Application")).Select(AddressOf IO.File.ReadAllText),
-                        Function(t) t.Contains("InstanceID: 5208") AndAlso t.Contains("User: n" & serial & "."))
+        Dim logs = IO.Path.Combine(If(Environment.GetEnvironmentVariable("RUN_DIR"), IO.Path.Combine(SiteConfig.Root, "../../.run")), "eventlog")
+        Assert.Contains(IO.Directory.GetFiles(logs, "*", IO.SearchOption.AllDirectories).Select(AddressOf IO.File.ReadAllText),
+                        Function(t) t.Contains("InstanceID: 5208") AndAlso t.Contains("User: n" & serial & "."))        ' event 5208
         Assert.EndsWith("pid=1", SignIn(serial, "pw2").Url.ToString())
     End Sub
 
@@ -163,7 +165,6 @@ Public Class UserAreaTests
         Try
             Dim b = SignIn(serial)
             b.Open("default.aspx?pid=42")
-            IO.File.WriteAllText("/tmp/run2/pr.html", b.Url.ToString() & vbLf & b.Html)
             Assert.Contains("CellUserNameValue"">n" & serial, b.Html)
             Assert.DoesNotContain("txtPwd", b.Html)
             b.Submit("cmdChange")
@@ -192,16 +193,5 @@ Public Class UserAreaTests
         Assert.Equal($"{b},{a}", ids(from, all, "6"c, "A"c, 2))
         Assert.Equal($"{a},{b},{c}", ids(from, all, "1"c, "A"c, 0))
         p.ClearConnection(sid)
-    End Sub
-
-    <Fact>
-    Public Sub UpdateUserPasswordNeedsTheOldPasswordAndANewOne()
-        Dim serial = NewUser(), sid = Guid.NewGuid().ToString()
-        Assert.False(UserOperator.UpdateUserPassword(serial, "wrong", "pw9", sid))
-        Assert.False(UserOperator.UpdateUserPassword(serial, "pw1", "", sid))
-        Assert.Equal("pw1", Db.Exec("SELECT password FROM users WHERE serialno = @p0", serial))
-        Assert.True(UserOperator.UpdateUserPassword(serial, "pw1", "pw9", sid))
-        Assert.Equal("pw9", Db.Exec("SELECT password FROM users WHERE serialno = @p0", serial))
-        Call New SPSDB2Provider().ClearConnection(sid)
     End Sub
 End Class

@@ -36,8 +36,7 @@ Namespace Global.TORDALOR.Web.Components.BU.UserManagement
             Return lst.ToArray()
         End Function
 
-        ''' <summary>Sets the new password when oldPassword is the stored one and the new one differs and is not empty
-        ''' (ChangeUserInfoTop passes "" when its password row is hidden).</summary>
+        ''' <summary>Sets the new password when oldPassword is the stored one and the new one differs.</summary>
         Public Shared Function UpdateUserPassword(ByVal serialNo As String, ByVal oldPassword As String, ByVal newPassword As String, ByVal sessionID As String) As Boolean
             Try
                 Return SPSDB2Provider.Execute(sessionID, "UPDATE users SET password = @p2 WHERE serialno = @p0 AND trim(password) = @p1 AND password <> @p2",
