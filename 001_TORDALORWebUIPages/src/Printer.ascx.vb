@@ -59,18 +59,6 @@ Public Class UI_PageModules_Admin_Printer
                 End If
                 ' The grid is bound only on the first request. On postback it is rebuilt from view
                 ' state, so checkbox and text edits reach btnSave.
-                If Page.IsPostBack Then
-                    Dim t As String = Request.Form("__EVENTTARGET")
-                    Dim c As Control = Page.FindControl(t)
-                    Response.Write("DBG[" & t & "|" & If(c Is Nothing, "null", c.GetType().Name & ":" & CType(c, System.Web.UI.WebControls.LinkButton).CommandArgument) & "]")
-                    Dim it As Control = dgPrinter.Controls(0).Controls(dgPrinter.Controls(0).Controls.Count - 1)
-                    For Each x As Control In it.Controls
-                        Response.Write("{" & x.GetType().Name & "/" & x.Controls.Count & "}")
-                        For Each y As Control In x.Controls
-                            Response.Write("(" & y.GetType().Name & ":" & y.UniqueID & ")")
-                        Next
-                    Next
-                End If
                 If Not Page.IsPostBack Then
                     dbBinding()
                     'If it has click link on page, select check box corresponding to link click
