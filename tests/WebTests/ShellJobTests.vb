@@ -1,5 +1,4 @@
 ' Sign-out and session time-out (issue 3). Run mode 3 is in ShellTests.
-Imports System.Net
 Imports System.Text.RegularExpressions
 
 Public Class ShellJobTests
@@ -31,24 +30,21 @@ Public Class ShellJobTests
         End Try
     End Sub
 
-    ''' <summary>A session the server has forgotten (as after Session.Timeout) comes back with a cookie it does not know.</summary>
+    ''' <summary>Sign-in sets Session.Timeout to WebTimeout (kept under Mono by SessionTimeoutModule); a minute's wait.</summary>
     <Fact>
-    Public Sub ExpiredSessionGoesToTheLoginPageWithTheTimeOutMinutes()
+    Public Sub IdleSessionGoesToTheLoginPageAfterWebTimeoutMinutes()
         Dim before = Db.Exec("SELECT webtimeout FROM syssetting")
         Try
-            Db.Exec("UPDATE syssetting SET webtimeout = 7")
-            Dim req = CType(WebRequest.Create(New Uri(New Uri(Browser.BaseUrl), "default.aspx?pid=41")), HttpWebRequest)
-            req.CookieContainer = New CookieContainer
-            req.CookieContainer.Add(New Uri(Browser.BaseUrl), New Cookie("ASP.NET_SessionId", Guid.NewGuid().ToString("N").Substring(0, 24)))
-            Using resp = req.GetResponse(), r As New IO.StreamReader(resp.GetResponseStream())
-                Assert.Contains("UI/Pages/login.aspx?Error=timeout", resp.ResponseUri.ToString())
-                Dim html = r.ReadToEnd()
-                Assert.Contains(Resources.Resource.ERROR03, html)
-                Assert.Matches("id=""lblTimeOutValue"">7<", html)
-            End Using
+            Db.Exec("UPDATE syssetting SET webtimeout = 1")
+            Dim b As New Browser
+            b.Login("isecadmin", "admin123")
+            Threading.Thread.Sleep(62000)
+            b.Open("default.aspx?pid=6")
+            Assert.Contains("UI/Pages/login.aspx?Error=timeout", b.Url.ToString())
+            Assert.Contains(Resources.Resource.ERROR03, b.Html)
+            Assert.Matches("id=""lblTimeOutValue"">1<", b.Html)
 
             ' 0 = no time-out: no minutes shown; below 0 = no database: ERROR10.
-            Dim b As New Browser
             Db.Exec("UPDATE syssetting SET webtimeout = 0")
             Assert.DoesNotContain("lblTimeOutValue", b.Open("UI/Pages/login.aspx"))
             Db.Exec("UPDATE syssetting SET webtimeout = -1")
