@@ -26,10 +26,9 @@ Public Class AdminSettingsTests
         Return CInt(Db.Exec("INSERT INTO jobinfo (userserialno, username, starttime, eventid, documentname, pages) VALUES (@p0, @p0, @p1, @p2, @p3, 1) RETURNING jobid", serial, time, eventId, doc))
     End Function
 
-    ''' <summary>How many entries of the site's event log (files below $RUN_DIR/eventlog) contain text.</summary>
+    ''' <summary>How many entries of the site's event log contain text.</summary>
     Private Shared Function Logged(text As String) As Integer
-        Dim dir = IO.Path.Combine(If(Environment.GetEnvironmentVariable("RUN_DIR"), IO.Path.Combine(SiteConfig.Root, "../../.run")), "eventlog")
-        Return IO.Directory.GetFiles(dir, "*", IO.SearchOption.AllDirectories).Count(Function(f) IO.File.ReadAllText(f).Contains(text))
+        Return SiteConfig.EventLogEntries().Where(Function(t) t.Contains(text)).Count()
     End Function
 
     Private Shared Function MonthEnd(d As Date) As Date

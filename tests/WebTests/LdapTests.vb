@@ -50,10 +50,9 @@ Public Class Slapd
                 "(SELECT ldaphostname, ldapport, ldapversion, ldapbasedn, ldapauthmethod FROM json_populate_record(NULL::syssetting, @p0::json))", old)
     End Sub
 
-    ''' <summary>The site's event log entries ($RUN_DIR/eventlog) holding all the texts.</summary>
+    ''' <summary>The site's event log entries holding all the texts.</summary>
     Public Shared Function Events(ParamArray texts() As String) As IEnumerable(Of String)
-        Dim logs = IO.Path.Combine(Environment.GetEnvironmentVariable("RUN_DIR"), "eventlog", "Application")
-        Return IO.Directory.GetFiles(logs).Select(AddressOf IO.File.ReadAllText).Where(Function(t) texts.All(AddressOf t.Contains)).ToList()
+        Return SiteConfig.EventLogEntries().Where(Function(t) texts.All(AddressOf t.Contains)).ToList()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -18,8 +18,7 @@ Public Class ShellJobTests
             b.Submit("btnYes")
             Assert.EndsWith("UI/Pages/LogoutComp.aspx", b.Url.ToString())
             Assert.Matches("<a id=""hlM2"" href=""login.aspx""", b.Html)
-            Dim log = IO.Path.Combine(Environment.GetEnvironmentVariable("RUN_DIR"), "eventlog", "Application")
-            Assert.Contains(IO.Directory.GetFiles(log).Select(AddressOf IO.File.ReadAllText),
+            Assert.Contains(SiteConfig.EventLogEntries(),
                             Function(t) t.Contains("InstanceID: 5204") AndAlso t.Contains("Username: " & name))
 
             b.Open("default.aspx?pid=1")

@@ -128,6 +128,12 @@ Public Module SiteConfig
         Call New Browser().Open("UI/Pages/login.aspx")
     End Sub
 
+    ''' <summary>The texts of the site's event log entries: Mono writes them as files below MONO_EVENTLOG_TYPE=local:folder.</summary>
+    Public Function EventLogEntries() As List(Of String)
+        Dim folder = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring("local:".Length)
+        Return IO.Directory.GetFiles(folder, "*", IO.SearchOption.AllDirectories).Select(AddressOf IO.File.ReadAllText).ToList()
+    End Function
+
     ''' <summary>Writes the run mode as the site keeps it (Mono's registry, MONO_REGISTRY_PATH).</summary>
     Public Sub SetRunMode(mode As Integer)
         Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ISec\Server")

@@ -152,8 +152,7 @@ Public Class UserAreaTests
         b.Submit("cmdChange", "txtPwd", "pw2")
         Assert.EndsWith("pid=421", b.Url.ToString())
         Assert.Equal("pw2", Db.Exec("SELECT password FROM users WHERE serialno = @p0", serial))
-        Dim logs = IO.Path.Combine(If(Environment.GetEnvironmentVariable("RUN_DIR"), IO.Path.Combine(SiteConfig.Root, "../../.run")), "eventlog")
-        Assert.Contains(IO.Directory.GetFiles(logs, "*", IO.SearchOption.AllDirectories).Select(AddressOf IO.File.ReadAllText),
+        Assert.Contains(SiteConfig.EventLogEntries(),
                         Function(t) t.Contains("InstanceID: 5208") AndAlso t.Contains("User: n" & serial & "."))        ' event 5208
         Assert.EndsWith("pid=1", SignIn(serial, "pw2").Url.ToString())
     End Sub
