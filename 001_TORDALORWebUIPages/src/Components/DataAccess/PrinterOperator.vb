@@ -22,7 +22,7 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
         End Function
 
         Public Shared Function CheckPrinterExist(ByVal printerName As String, ByVal sessionID As String) As Boolean
-            Return SPSDB2Provider.Query(sessionID, "SELECT 1 FROM printers WHERE printername = @p0", printerName?.Replace("''", "'")).Tables(0).Rows.Count > 0
+            Return SPSDB2Provider.Query(sessionID, "SELECT 1 FROM printers WHERE printername = @p0", SPSDB2Provider.AsTyped(printerName)).Tables(0).Rows.Count > 0
         End Function
 
         Public Shared Sub AddPrinter(ByVal printerName As String, ByVal isPrinted As Char, ByVal isLimited As Char, ByVal sessionID As String)
@@ -35,7 +35,7 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
 
         Public Shared Function GetPrinterSettings(ByVal printerName As String, ByVal sessionID As String) As PrinterInfo
             Dim objPrinterInfo As New PrinterInfo
-            For Each dr As DataRow In SPSDB2Provider.Query(sessionID, "SELECT printable, limitation FROM printers WHERE printername = @p0", printerName?.Replace("''", "'")).Tables(0).Rows
+            For Each dr As DataRow In SPSDB2Provider.Query(sessionID, "SELECT printable, limitation FROM printers WHERE printername = @p0", SPSDB2Provider.AsTyped(printerName)).Tables(0).Rows
                 objPrinterInfo.Printable = CBool(dr("printable"))
                 objPrinterInfo.Limitation = CBool(dr("limitation"))
             Next

@@ -56,6 +56,11 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
             End Try
         End Function
 
+        ''' <summary>Text as it was typed: the callers double single quotes for the string-built SQL they were written for.</summary>
+        Public Shared Function AsTyped(ByVal value As String) As String
+            Return If(value, "").Replace("''", "'")
+        End Function
+
         Public Shared Function Query(ByVal sessionID As String, ByVal sql As String, ByVal ParamArray args As Object()) As DataSet
             Return Run(sessionID, sql, args, Function(cmd)
                                                  Dim ds As New DataSet

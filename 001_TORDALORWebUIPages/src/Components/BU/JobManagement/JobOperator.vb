@@ -9,11 +9,6 @@ Namespace Global.TORDALOR.Web.Components.BU.JobManagement
             Return If(value = ChrW(0), "", CStr(value))
         End Function
 
-        ''' <summary>Text as the agent sent it (ReceiveSendJobInfo doubles quotes for SQL text).</summary>
-        Private Shared Function Text(ByVal value As String) As String
-            Return If(value, "").Replace("''", "'")
-        End Function
-
         Private Shared Function ToJobInfo(ByVal dr As DataRow) As JobInfo
             Return New JobInfo With {.JobID = dr("jobid"), .LCJobID = dr("lcjobid"), .PbPJobID = dr("pbpjobid"), .UserName = dr("username"),
                 .UserSerialNo = dr("userserialno"), .ApproverName = dr("approvername"), .Description = dr("description"), .ComputerName = dr("computername"),
@@ -35,10 +30,10 @@ Namespace Global.TORDALOR.Web.Components.BU.JobManagement
             Try
                 With jobInfo
                     Return SPSDB2Provider.Execute(sessionID, "INSERT INTO jobinfo (" & JobColumns & ") VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17, @p18, @p19, @p20, @p21, @p22, @p23, @p24, @p25, @p26, @p27, @p28, @p29, @p30, @p31, @p32)",
-                        .LCJobID, .PbPJobID, Text(.UserName), If(.UserSerialNo, ""), If(.ApproverName, ""), Text(.Description), Text(.ComputerName),
-                        If(.IPAddress, ""), Text(.Hostname), Text(.MACAddress), If(.StartTime, ""), If(.EventTime, ""), If(.EndTime, ""),
-                        Text(.DocumentName), .Pages, .PagesCurrent, Text(.PaperName), If(.PaperSize, ""), Flag(.Color), Flag(.Duplex), .Copies,
-                        Text(.PrinterName), Text(.PortName), Text(.Application), Text(.OS), Flag(.Header), Flag(.Footer), Flag(.WaterMark),
+                        .LCJobID, .PbPJobID, SPSDB2Provider.AsTyped(.UserName), If(.UserSerialNo, ""), If(.ApproverName, ""), SPSDB2Provider.AsTyped(.Description), SPSDB2Provider.AsTyped(.ComputerName),
+                        If(.IPAddress, ""), SPSDB2Provider.AsTyped(.Hostname), SPSDB2Provider.AsTyped(.MACAddress), If(.StartTime, ""), If(.EventTime, ""), If(.EndTime, ""),
+                        SPSDB2Provider.AsTyped(.DocumentName), .Pages, .PagesCurrent, SPSDB2Provider.AsTyped(.PaperName), If(.PaperSize, ""), Flag(.Color), Flag(.Duplex), .Copies,
+                        SPSDB2Provider.AsTyped(.PrinterName), SPSDB2Provider.AsTyped(.PortName), SPSDB2Provider.AsTyped(.Application), SPSDB2Provider.AsTyped(.OS), Flag(.Header), Flag(.Footer), Flag(.WaterMark),
                         Flag(.DHI), .EventID, If(.SoftwareVersion, ""), If(.SettingVersion, ""), Flag(.LocalLog)) > 0
                 End With
             Catch ex As Exception

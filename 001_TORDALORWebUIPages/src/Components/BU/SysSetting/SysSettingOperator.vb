@@ -28,7 +28,7 @@ Namespace Global.TORDALOR.Web.Components.BU.SysSetting
         ''' <summary>webContact comes with its quotes doubled for an SQL literal (AdminSetENVConfirm); stored as typed.</summary>
         Public Shared Function UpdateSysSetting(ByVal webTimeout As Integer, ByVal webContact As String, ByVal sessionID As String) As Boolean
             Try
-                Return SPSDB2Provider.Execute(sessionID, "UPDATE syssetting SET webtimeout = @p0, webcontact = @p1", webTimeout, Replace(If(webContact, ""), "''", "'")) > 0
+                Return SPSDB2Provider.Execute(sessionID, "UPDATE syssetting SET webtimeout = @p0, webcontact = @p1", webTimeout, SPSDB2Provider.AsTyped(webContact)) > 0
             Catch ex As Exception
                 Return False
             End Try

@@ -25,7 +25,7 @@ Namespace Global.TORDALOR.Web.Components.BU.UserManagement
         End Function
 
         Public Shared Function GetUserInfoByUserName(ByVal userName As String, ByVal sessionID As String) As UserInfo
-            Return GetUserInfo("username", userName?.Replace("''", "'"), sessionID)
+            Return GetUserInfo("username", SPSDB2Provider.AsTyped(userName), sessionID)
         End Function
 
         Public Shared Function GetAllGroupCodes(ByVal sessionID As String) As String()
