@@ -34,7 +34,6 @@ Public Class FixProcess
         End If
 
         objSubKey = objKey.OpenSubKey(LastKey(objReg.KeyPath), True)
-        If objSubKey Is Nothing Then Return ""
         strValue = objSubKey.GetValue(objReg.KeyValueName)
         objSubKey.Close()
         Return strValue

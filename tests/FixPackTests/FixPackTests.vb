@@ -68,7 +68,7 @@ Public Class JobTests
         Do Until Directory.Exists(strRoot + "/stubs")
             strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c))
         Loop
-        Dim objInfo As New ProcessStartInfo("mono", """" + t + "/pkg/FixPack1Common.exe""") With {.UseShellExecute = False}
+        Dim objInfo As New ProcessStartInfo("mono", """" + t + "/pkg/FixPack1Common.exe""") With {.UseShellExecute = False, .RedirectStandardError = True}
         objInfo.EnvironmentVariables("MONO_IOMAP") = "all"
         objInfo.EnvironmentVariables("MONO_REGISTRY_PATH") = t + "/reg"
         objInfo.EnvironmentVariables("ISEC_IISRESET_LOG") = t + "/iis.log"
@@ -106,17 +106,22 @@ Public Class JobTests
             objX = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             strDisplay = ":" + objX.StandardOutput.ReadLine()
         End If
-        Dim objProcess As Process = Start(t, strDisplay)
+        Dim objProcess As Process = Nothing
         Dim blnShown As Boolean = False
-        For i As Integer = 1 To 120
-            If objProcess.WaitForExit(500) Then Exit For
-            ' Mono mis-encodes a non-ASCII title in WM_NAME, which xdotool searches: match its ASCII head.
-            If XTool(strDisplay, "search --name ISec") <> "" Then
-                blnShown = True
-                XTool(strDisplay, "key Return")
-            End If
+        ' Mono's WinForms at times cannot open the display and the program ends without a dialog: run it again then.
+        For intTry As Integer = 1 To 3
+            objProcess = Start(t, strDisplay)
+            For i As Integer = 1 To 120
+                If objProcess.WaitForExit(500) Then Exit For
+                ' Mono mis-encodes a non-ASCII title in WM_NAME, which xdotool searches: match its ASCII head.
+                If XTool(strDisplay, "search --name ISec") <> "" Then
+                    blnShown = True
+                    XTool(strDisplay, "key Return")
+                End If
+            Next
+            If Not objProcess.HasExited Then objProcess.Kill()
+            If blnShown OrElse Not objProcess.StandardError.ReadToEnd().Contains("Could not open display") Then Exit For
         Next
-        If Not objProcess.HasExited Then objProcess.Kill()
         If objX IsNot Nothing Then objX.Kill()
         Assert.True(blnShown)
         Assert.Equal(1, objProcess.ExitCode)
