@@ -38,7 +38,7 @@ Public Class AdminSettingsTests
     <Fact>
     Public Sub AdminSavesTimeoutAndContact()
         Dim saved = SaveSettings()
-        Dim timeout = New Random().Next(30, 999).ToString(), contact = "O'Hara " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim timeout = New Random().Next(30, 999).ToString(), contact = "O'Hara <" & Guid.NewGuid().ToString("N").Substring(0, 6) & ">"
         Dim events = Logged("New TimeOut: " & timeout & ". Changer: isecadmin")
         Try
             Dim b As New Browser
@@ -49,7 +49,7 @@ Public Class AdminSettingsTests
             Assert.DoesNotContain("pid=611", b.Url.ToString())
             b.Submit("btnSend", "txtWebTimeout", timeout, "txtWebContact", contact)
             Assert.EndsWith("pid=611", b.Url.ToString())
-            Assert.Contains(contact.Substring(7), b.Html)
+            Assert.Contains("&lt;" & contact.Substring(8, 6) & "&gt;", b.Html)      ' posted with "<", shown encoded
             b.Submit("btnHai")
             Assert.EndsWith("pid=612", b.Url.ToString())
             Assert.Equal(timeout & "|" & contact, Db.Exec("SELECT webtimeout || '|' || webcontact FROM syssetting"))

@@ -68,6 +68,7 @@ Public Class AgentTests
         Assert.Equal("Unknown", V(r, "UserInfo/SerialNo"))
         Assert.Equal(CStr(Db.Exec("SELECT pagescurrent FROM users WHERE serialno = 'Unknown'")), V(r, "UserInfo/PagesCurrent"))
         Assert.Equal("Unknown", Db.Exec("SELECT username FROM jobinfo WHERE description = @p0", name))
+        Assert.Contains("WARNING01", New Browser().Login("Unknown", ""))       ' the shared account has no rights
     End Sub
 
     <Fact>
@@ -152,6 +153,20 @@ Public Class AgentTests
         Finally
             IO.Directory.Delete(IO.Path.Combine(SiteConfig.Root, "ASU"), True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ManyAgentSessionsLeaveTheDatabaseConnectionsBounded()
+        ' Agents send no cookie: every request is a new session. More of them than PostgreSQL's max_connections.
+        For i = 1 To 1000
+            Assert.Equal("0", V(Post("QuerySetting", Query("Setting", "20070702.1")), "QuerySetting/NeedsToUpdate"))
+        Next
+        Assert.InRange(CLng(Db.Exec("SELECT count(*) FROM pg_stat_activity WHERE datname = 'tordalor'")), 1L, 100L)   ' Npgsql's pool size
+        Dim user = NewUser()
+        Assert.Equal("0", V(Post("JobInfo", Job("Logging mode", user, 1)), "PrintableCode"))
+        Dim b As New Browser
+        b.Login(user, "pw")
+        Assert.EndsWith("default.aspx?pid=1", b.Url.ToString(), StringComparison.OrdinalIgnoreCase)
     End Sub
 
     <Fact>

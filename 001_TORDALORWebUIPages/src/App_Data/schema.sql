@@ -1,7 +1,7 @@
 -- TORDALOR database (PostgreSQL, in place of DB2). Loaded once into database tordalor by run.sh start.
--- Text is stored as the callers pass it (their quotes already doubled). Times of jobs are text "yyyy/MM/dd HH:mm:ss".
+-- Times of jobs are text "yyyy/MM/dd HH:mm:ss".
 
--- Role: one digit 1-7, bit mask 4 user / 2 approver / 1 admin. NoLimitation '1' = no page limit.
+-- Role: one digit 0-7, bit mask 4 user / 2 approver / 1 admin; 0 no rights (the shared Unknown account). NoLimitation '1' = no page limit.
 CREATE TABLE IF NOT EXISTS users (
     serialno          varchar(64)  PRIMARY KEY,
     username          varchar(256) NOT NULL,
@@ -15,13 +15,11 @@ CREATE TABLE IF NOT EXISTS users (
     pageslimitprinted integer      NOT NULL DEFAULT 0,
     nolimitation      char(1)      NOT NULL DEFAULT '0'
 );
-CREATE INDEX IF NOT EXISTS users_username ON users (username);
-CREATE INDEX IF NOT EXISTS users_approverserialno ON users (approverserialno);
 
 -- The one settings row. resettype: 1 every N days, 2 weekly, 3 monthly on day resetdate1, 4 month end,
 -- 5 yearly (resetdate1 = month*100+day); resetdate1 for type 2: 1 = Sunday .. 7; resetdatetime = next reset.
 CREATE TABLE IF NOT EXISTS syssetting (
-    id                integer      PRIMARY KEY DEFAULT 1 CHECK (id = 1),
+    id                integer      PRIMARY KEY DEFAULT 1,
     webtimeout        integer      NOT NULL DEFAULT 20,
     webcontact        varchar(256) NOT NULL DEFAULT '',
     ldaphostname      varchar(256) NOT NULL DEFAULT '127.0.0.1',
@@ -74,8 +72,6 @@ CREATE TABLE IF NOT EXISTS jobinfo (
     settingversion  text         NOT NULL DEFAULT '',
     locallog        varchar(1)   NOT NULL DEFAULT '0'
 );
-CREATE INDEX IF NOT EXISTS jobinfo_starttime ON jobinfo (starttime);
-CREATE INDEX IF NOT EXISTS jobinfo_userserialno ON jobinfo (userserialno);
 
 CREATE TABLE IF NOT EXISTS printers (
     printername varchar(256) PRIMARY KEY,

@@ -3,7 +3,7 @@ Namespace Global.TORDALOR.Web.Components
     ''' Under Mono 6.8 an InProc session keeps the time-out it began with (web.config: 20 minutes), so a later
     ''' Session.Timeout = n (login.aspx.vb, GetTimeOut) is lost. This module keeps each page's Session.Timeout and
     ''' the time of the request in the session, and empties a session left idle longer than that on its next
-    ''' request, which Default.aspx then treats as timed out. Mono still ends every session idle for 20 minutes.
+    ''' request, which Default.aspx then treats as timed out. Mono never ends an expired session here (no Session_End).
     ''' Registered in web.config (system.web/httpModules).
     ''' </summary>
     Public Class SessionTimeoutModule

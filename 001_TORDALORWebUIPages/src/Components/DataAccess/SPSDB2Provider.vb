@@ -3,53 +3,36 @@ Imports Npgsql
 
 Namespace Global.TORDALOR.Web.Components.DataAccess
     ''' <summary>
-    ''' Database access (PostgreSQL in place of DB2). Connections are kept per key (session ID or
-    ''' "SessionThread"); every query of the library goes through the Shared Query/Execute with that key.
+    ''' Database access (PostgreSQL in place of DB2). Every query opens a connection from Npgsql's pool and gives
+    ''' it back when done, so nothing is held per key (session ID or "SessionThread"); the key stays in the calls.
     ''' </summary>
     Public Class SPSDB2Provider
-        Private Shared ReadOnly dicConnections As New Dictionary(Of String, NpgsqlConnection)
         Private Shared strErrMsg As String = ""
         ' Column order of the job list and its CSV: job ID, status, start time, user, document, pages, total pages.
         Private Shared ReadOnly strJobSortColumns As String() = {"j.jobid", """Status""", "j.starttime", "j.username", "j.documentname", "j.pages", "j.pagescurrent"}
         Private Const JobHeadings As String = "ジョブ ID,状況,印刷開始日時,ユーザー名,ドキュメント名,印刷枚数,累計印刷枚数"
 
-        Private Shared Function ConnectionString() As String
+        ''' <summary>An open connection from the pool; throws when the database cannot be reached.</summary>
+        Private Shared Function Open() As NpgsqlConnection
             Dim csb As New NpgsqlConnectionStringBuilder(System.Configuration.ConfigurationManager.ConnectionStrings("TORDALOR").ConnectionString)
             Dim strPort As String = Environment.GetEnvironmentVariable("TORDALOR_DB_PORT")
             If Not String.IsNullOrEmpty(strPort) Then csb.Port = CInt(strPort)
-            Return csb.ConnectionString
+            Dim conn As New NpgsqlConnection(csb.ConnectionString)
+            conn.Open()
+            Return conn
         End Function
 
-        ''' <summary>The open connection of the key; opened (again) when missing or not open.</summary>
-        Public Shared Function Connection(ByVal sessionID As String) As NpgsqlConnection
-            SyncLock dicConnections
-                Dim conn As NpgsqlConnection = Nothing
-                If dicConnections.TryGetValue(sessionID, conn) Then
-                    If conn.State = ConnectionState.Open Then Return conn
-                    conn.Dispose()
-                    dicConnections.Remove(sessionID)
-                End If
-                conn = New NpgsqlConnection(ConnectionString())
-                conn.Open()
-                dicConnections(sessionID) = conn
-                Return conn
-            End SyncLock
-        End Function
-
-        ''' <summary>Runs sql on the key's connection; args are bound in order as @p0, @p1, ... (Nothing = NULL).</summary>
+        ''' <summary>Runs sql on a pooled connection; args are bound in order as @p0, @p1, ... (Nothing = NULL).</summary>
         Private Shared Function Run(Of T)(ByVal sessionID As String, ByVal sql As String, ByVal args As Object(), ByVal work As Func(Of NpgsqlCommand, T)) As T
             ' A lone array argument (e.g. String()) or Nothing arrives as the ParamArray itself: bind it as one value.
             If args Is Nothing OrElse args.GetType() IsNot GetType(Object()) Then args = New Object() {args}
             Try
-                Dim conn As NpgsqlConnection = Connection(sessionID)
-                SyncLock conn
-                    Using cmd As New NpgsqlCommand(sql, conn)
-                        For i As Integer = 0 To args.Length - 1
-                            cmd.Parameters.AddWithValue("p" & i, If(args(i), DBNull.Value))
-                        Next
-                        Return work(cmd)
-                    End Using
-                End SyncLock
+                Using conn As NpgsqlConnection = Open(), cmd As New NpgsqlCommand(sql, conn)
+                    For i As Integer = 0 To args.Length - 1
+                        cmd.Parameters.AddWithValue("p" & i, If(args(i), DBNull.Value))
+                    Next
+                    Return work(cmd)
+                End Using
             Catch ex As Exception
                 strErrMsg = ex.Message
                 Throw
@@ -76,36 +59,22 @@ Namespace Global.TORDALOR.Web.Components.DataAccess
             Return Run(sessionID, sql, args, Function(cmd) cmd.ExecuteNonQuery())
         End Function
 
+        ''' <summary>Tries the database: a connection is opened and given back; throws when it cannot be reached.</summary>
         Public Sub CreateConnection(ByVal sessionID As String)
-            Connection(sessionID)
+            Open().Dispose()
         End Sub
 
-        Public Function GetConnection(ByVal sessionID As String) As NpgsqlConnection
-            Return Connection(sessionID)
-        End Function
+        Public Sub GetConnection(ByVal sessionID As String)
+            CreateConnection(sessionID)
+        End Sub
 
+        ''' <summary>Nothing is held for a key: each query gives its connection back to the pool.</summary>
         Public Sub ClearConnection(ByVal sessionID As String)
-            Dim conn As NpgsqlConnection = Nothing
-            SyncLock dicConnections
-                If Not dicConnections.TryGetValue(sessionID, conn) Then Return
-                dicConnections.Remove(sessionID)
-            End SyncLock
-            SyncLock conn
-                conn.Dispose()
-            End SyncLock
         End Sub
 
+        ''' <summary>Closes the pool's idle connections (the application ends).</summary>
         Public Sub ClearConnection()
-            Dim conns As NpgsqlConnection()
-            SyncLock dicConnections
-                conns = New List(Of NpgsqlConnection)(dicConnections.Values).ToArray()
-                dicConnections.Clear()
-            End SyncLock
-            For Each conn As NpgsqlConnection In conns
-                SyncLock conn
-                    conn.Dispose()
-                End SyncLock
-            Next
+            NpgsqlConnection.ClearAllPools()
         End Sub
 
         Public ReadOnly Property GetErrMsg() As String

@@ -4,9 +4,8 @@ Namespace Global.TORDALOR.Web.Components.BU.UserManagement
         Public Property SerialNo As String = ""
         Public Property UserName As String = ""
         Public Property Password As String = ""
-        ''' <summary>Digit "1"-"7": bit mask 4 user, 2 approver, 1 admin.</summary>
+        ''' <summary>Digit "0"-"7": bit mask 4 user, 2 approver, 1 admin; "0" no rights.</summary>
         Public Property Role As String = ""
-        Public Property GroupCode As String = ""
         Public Property ApproverSerialNo As String = ""
         Public Property NoLimitation As String = "0"
         Public Property PagesCurrent As Integer

@@ -9,7 +9,6 @@ Namespace Global.TORDALOR.Web.Components.BU.UserManagement
                 objUserInfo.UserName = dr("username")
                 objUserInfo.Password = dr("password")
                 objUserInfo.Role = dr("role")
-                objUserInfo.GroupCode = dr("groupcode")
                 objUserInfo.ApproverSerialNo = dr("approverserialno")
                 objUserInfo.NoLimitation = dr("nolimitation")
                 objUserInfo.PagesCurrent = dr("pagescurrent")
@@ -55,9 +54,10 @@ Namespace Global.TORDALOR.Web.Components.BU.UserManagement
             End Try
         End Function
 
-        ''' <summary>Creates the shared account of unknown job users (serial no = user name = UnknownUserName), if missing.</summary>
+        ''' <summary>Creates the shared account of unknown job users (serial no = user name = UnknownUserName), if missing,
+        ''' with no rights (role 0): signing in as it shows no menus.</summary>
         Public Shared Sub CreateUnknownUser(ByVal sessionID As String)
-            SPSDB2Provider.Execute(sessionID, "INSERT INTO users (serialno, username, role) VALUES (@p0, @p0, '4') ON CONFLICT (serialno) DO NOTHING", Resources.Resource.UnknownUserName)
+            SPSDB2Provider.Execute(sessionID, "INSERT INTO users (serialno, username, role) VALUES (@p0, @p0, '0') ON CONFLICT (serialno) DO NOTHING", Resources.Resource.UnknownUserName)
         End Sub
 
         Public Shared Function UpdateUserPagesCurrent(ByVal serialNo As String, ByVal pages As Integer, ByVal sessionID As String) As Boolean
