@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Module Files
     Function NewDir() As String
         NewDir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))

@@ -71,6 +71,10 @@ Public Class AdminSettingsTests
             SiteConfig.SetRunMode(2)
             Dim b As New Browser
             b.Login("isecadmin", "admin123")
+            Db.Exec("UPDATE syssetting SET limitationenabled = 0")
+            b.Open("default.aspx?pid=61")
+            b.Submit("btnSend", "txtWebTimeout", "35")                    ' limitation off: no reset type is posted
+            Assert.EndsWith("pid=611", b.Url.ToString())
             b.Open("default.aspx?pid=61")
             b.Submit("btnSend", "chkBoxLimitationEnabled", "on", "LOPType", "LOPType3", "LOPTypeMonth", "LOPType32", "Interval3", "2", "ddlHour", "23", "ddlMinute", "45")
             Assert.EndsWith("pid=611", b.Url.ToString())
