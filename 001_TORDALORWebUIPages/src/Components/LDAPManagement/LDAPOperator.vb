@@ -24,6 +24,12 @@ Namespace Global.TORDALOR.Web.Components.BU.LDAPManagement
                 Return False
             Finally
                 Try
+                    ' Mono's Disconnect closes a bound user's stream before it stops the reader thread,
+                    ' whose ObjectDisposedException then ends the process; anonymous, it stops it first.
+                    If conn.Connected Then conn.Bind(protocolVersion, "", "")
+                Catch ex As Exception
+                End Try
+                Try
                     conn.Disconnect()
                 Catch ex As Exception
                 End Try
