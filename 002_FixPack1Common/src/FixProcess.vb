@@ -21,7 +21,7 @@ Public Class FixProcess
     Declare Function CloseServiceHandle Lib "advapi32.dll" (ByVal hSCObject As IntPtr) As Boolean
     Declare Function ChangeServiceConfig Lib "advapi32.dll" Alias "ChangeServiceConfigW" (ByVal hService As Integer, ByVal dwServiceType As ServiceType, ByVal dwStartType As Integer, ByVal dwErrorControl As Integer, ByVal lpBinaryPathName As String, ByVal lpLoadOrderGroup As String, ByVal lpdwTagId As Integer, ByVal lpDependencies As String, ByVal lpServiceStartName As String, ByVal lpPassword As String, ByVal lpDisplayName As String) As Boolean
     ''' <summary>
-    ''' Returns "" when any parent key cannot be opened. For "SOFTWARE\A\B", Index is 2, so
+    ''' Returns "" when any key of the path cannot be opened. For "SOFTWARE\A\B", Index is 2, so
     ''' OpenLocalKey opens "SOFTWARE\A" and "B" is opened from it.
     ''' </summary>
     Public Function GetRegValue(ByVal objReg As UserRegistryKey) As String
@@ -34,6 +34,10 @@ Public Class FixProcess
         End If
 
         objSubKey = objKey.OpenSubKey(LastKey(objReg.KeyPath), True)
+        objKey.Close()
+        If (objSubKey Is Nothing) Then
+            Return ""
+        End If
         strValue = objSubKey.GetValue(objReg.KeyValueName)
         objSubKey.Close()
         Return strValue
@@ -83,6 +87,7 @@ Public Class FixProcess
                     objKey(intCount) = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strTempKey(intCount), True)
                 Else
                     objKey(intCount) = objKey(intCount - 1).OpenSubKey(strTempKey(intCount), True)
+                    objKey(intCount - 1).Close()
                 End If
             Next
             OpenLocalKey = objKey(intIndex)
@@ -399,6 +404,7 @@ Public Class FixProcess
             End If
             Dim strVersion As String
             strVersion = regkey.GetValue("Version")
+            regkey.Close()
             If CInt(strVersion) = 8 Or CInt(strVersion) = 9 Then
                 CheckDB2Exist = True
             Else
@@ -421,6 +427,7 @@ Public Class FixProcess
                 CheckIISExist = False
                 Exit Function
             End If
+            regkey.Close()
             CheckIISExist = True
         Catch ex As Exception
             CheckIISExist = False
@@ -447,6 +454,7 @@ Public Class FixProcess
         Try
             regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\aspnet_state", False)
             Dim vs As String = regKey.GetValue("Start").ToString()
+            regKey.Close()
             ' A Start value of 4 means the service is disabled, as listed under dwStartType below.
             If vs.Trim(New Char() {" "c}) = "4" Then
                 Return True
@@ -478,6 +486,7 @@ Public Class FixProcess
             End If
             Dim hService As IntPtr = OpenService(hSCmanager_long, "aspnet_state", dwStartType)
             If hService.ToInt32() = 0 Then
+                CloseServiceHandle(hSCmanager_long)
                 Exit Sub
             End If
 

@@ -32,12 +32,7 @@ Public Module SubMain
         If Not objFix.CheckIISExist() Then Return Fail(Messages.STR_IIS_DOES_NOT_INSTALL)
         If Not objFix.CheckDB2Exist() Then Return Fail(Messages.STR_DB2_DOES_NOT_SETUP)
         Dim objKey As New UserRegistryKey With {.KeyPath = "SOFTWARE\IBM\ISecServer", .KeyValueName = "InstallPath"}
-        Dim strServer As String = ""
-        Try
-            strServer = objFix.GetRegValue(objKey)
-        Catch ex As Exception
-            ' A missing key (GetRegValue opens it without a check) leaves the folder empty, as a missing value does.
-        End Try
+        Dim strServer As String = objFix.GetRegValue(objKey)
         If strServer = "" Then Return Fail(Messages.STR_CANNOT_FIND_KEY + objKey.KeyPath)
         If Not objFix.CheckString(strServer) OrElse strServer.Length > 220 Then Return Fail(Messages.STR_FOLDER_NAME_TOO_LONG)
         If Not objFix.ReadKeyValue(strSource) Then Return Fail(Messages.STR_ERROR_READ_CFG)

@@ -32,6 +32,12 @@ Public Class RuleTests
         Assert.False(New FixProcess().ReadKeyValue(strDir + "/none"))
     End Sub
 
+    <Fact> Sub MissingLastKeyGivesEmptyValue()
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\FixPackTests").Close()
+        Dim objKey As New UserRegistryKey With {.KeyPath = "SOFTWARE\FixPackTests\None", .KeyValueName = "InstallPath"}
+        Assert.Equal("", New FixProcess().GetRegValue(objKey))
+    End Sub
+
     <Fact> Sub CopySkipsServerDataAndCfgFiles()
         Dim strSource As String = NewDir(), strDest As String = NewDir()
         For Each strName As String In {"a", "IBMISSVR.CFG", "IBMISLIS.CFG", "SERVERDATA/b", "web/c", "web/IBMISLIS.CFG", "web/SERVERDATA/d"}
