@@ -28,9 +28,9 @@ Public Class UI_PageModules_Admin_AdminChangeLDAPSettingsComp
                                   & "入力した値を確認してもう一度実行してください。"
                     End If
                 Case Else
-                    ' False avoids ending the response with a ThreadAbortException, so the rest of
-                    ' the page lifecycle still runs.
-                    Response.Redirect("default.aspx?pid=1", False)
+                    ' True ends the response here, so nothing of this page runs or is rendered; the
+                    ' ThreadAbortException passes through the empty Catch.
+                    Response.Redirect("default.aspx?pid=1", True)
             End Select
         Catch ex As Exception
         End Try

@@ -105,6 +105,7 @@ Partial Class UI_PageModules_Admin_AdminChangeLDAPSettingsConfirm
                     Response.Redirect("default.aspx?pid=1", False)
             End Select
         Catch ex As Exception
+            Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 1, ex.Message.ToString, "Page_Load()", EventLogEntryType.Error, 5004)
         End Try
 
     End Sub
@@ -134,14 +135,15 @@ Partial Class UI_PageModules_Admin_AdminChangeLDAPSettingsConfirm
             ' The new settings are saved only after a connection with them succeeds. The test uses
             ' empty credentials.
             If Components.BU.LDAPManagement.LDAPOperator.LDAPAuthentication(1, strNewHostname, intNewPortNumber, "", "", strNewBaseDN, intNewAuthenMethod, intNewProtocolVersion) Then
-                ' When the update returns False, nothing is logged and no redirect is issued, so
-                ' this page renders again.
+                ' When the update returns False, the save is reported as a failed connection.
                 If Components.BU.SysSetting.SysSettingOperator.UpdateLDAPSetting(strNewHostname, intNewPortNumber, intNewProtocolVersion, strNewBaseDN, intNewAuthenMethod, Session.SessionID.ToString) Then
                     ' Event id 5209 matches the EventLogMessage5209 resource. The entry records
                     ' every new value in plain text.
                     Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, CType(1, String), "Update LDAP Settings. New Hostname: " & strNewHostname & ". New Port number: " & intNewPortNumber & ". New Protocol Version:" & intNewProtocolVersion & ". New Base DN: " & strNewBaseDN & ". New Authentication Method: " & intNewAuthenMethod, "btnYes_Click()", EventLogEntryType.Information, 5209)
                     'Update successfully, redirect with the successful connection flag.
                     Response.Redirect("default.aspx?pid=662" & "&Connection=G", False)
+                Else
+                    Response.Redirect("default.aspx?pid=662" & "&Connection=NG", False)
                 End If
             Else
                 'Redirect with the failed connection flag.

@@ -148,6 +148,9 @@ Public Class ApproverUserInfoList
                     chrSortBy = "1"
 
                 End If
+            Else
+                ' A postback, such as a page link, keeps the sort column of the session.
+                chrSortBy = CChar(Session(sessionSortBy))
             End If
 
             'Add Mark after Header Name

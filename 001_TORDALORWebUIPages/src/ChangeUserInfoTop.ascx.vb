@@ -60,7 +60,7 @@ Public Class ChangeUserInfoTop
                                 Session(Resources.Resource.SessionPageTypeID) = 4
                             Else
                                 'all other roles get routed to start page
-                                Response.Redirect("default.aspx?pid=1", False)
+                                Response.Redirect("default.aspx?pid=1", True)
                             End If
 
                         Case "5"
@@ -72,7 +72,7 @@ Public Class ChangeUserInfoTop
                                 Session(Resources.Resource.SessionPageTypeID) = 2
                             Else
                                 'all other roles get routed to start page
-                                Response.Redirect("default.aspx?pid=1", False)
+                                Response.Redirect("default.aspx?pid=1", True)
                             End If
 
                         Case "6"
@@ -83,12 +83,12 @@ Public Class ChangeUserInfoTop
                                 Session(Resources.Resource.SessionPageTypeID) = 1
                             Else
                                 'all other roles get routed to start page
-                                Response.Redirect("default.aspx?pid=1", False)
+                                Response.Redirect("default.aspx?pid=1", True)
                             End If
 
                         Case Else
                             'all other roles get routed to start page
-                            Response.Redirect("default.aspx?pid=1", False)
+                            Response.Redirect("default.aspx?pid=1", True)
                     End Select
 
                 End If
@@ -182,7 +182,8 @@ Public Class ChangeUserInfoTop
 
                     'save old password in an extra session field for checking later on if changed
                     Session(Resources.Resource.SessionOldPassword) = Trim(objUserInfo.Password)
-                    txtPwd.Attributes.Add("value", objUserInfo.Password)
+                    ' The password is not sent to the browser: an empty box keeps it.
+                    txtPwd.Attributes.Add("value", "")
 
                     CellPagesValue.Text = objUserInfo.PagesCurrent
                     txtPagesDefault.Text = objUserInfo.PagesLimitDefault
@@ -198,6 +199,8 @@ Public Class ChangeUserInfoTop
             Page.DataBind()
 
 
+        Catch ex As System.Threading.ThreadAbortException
+            ' A redirect to the start page ended the response: no error.
         Catch ex As Exception
             'stop writing traceinfo to xml file
             objTrace.InException = True
@@ -245,11 +248,11 @@ Public Class ChangeUserInfoTop
             objTrace.AddVariable("strSelectedSerialNo", strSelectedSerialNo)
             objTrace.AddVariable("Session(OldPass)", "***")
 
-            Dim pwd As String = If(ReadConfigFile.WebEditPwdKeyValue, txtPwd.Text, Session(strPwdKey)) ' editing off: the row is hidden, keep the password
+            Dim pwd As String = If(ReadConfigFile.WebEditPwdKeyValue AndAlso txtPwd.Text <> "", txtPwd.Text, Session(strPwdKey)) ' editing off or an empty box: keep the password
 
             If Session(strPwdKey) <> pwd Or CompareLimitationSettings() Then
                 'update password
-                If UpdateUserPassword(strSelectedSerialNo, Session(strPwdKey), pwd, Session.SessionID.ToString) Then
+                If Session(strPwdKey) <> pwd AndAlso UpdateUserPassword(strSelectedSerialNo, Session(strPwdKey), pwd, Session.SessionID.ToString) Then
 
                     '// write eventlog
                     Dim strChanger As String = GetUserInfoBySerialNo(Session(Resources.Resource.SessionSerialNoName), Session.SessionID.ToString).UserName
@@ -330,7 +333,8 @@ Public Class ChangeUserInfoTop
             End If
 
         Catch ex As Exception
-
+            ' A limit that is not a number: the caller shows the error and saves nothing.
+            Throw
         End Try
     End Function
 

@@ -259,6 +259,8 @@ Partial Public Class DisplayPrintStateList
                 ds = objSPSDB2Provider.GetJobInfoBySerialNo_New(Session(strSessionFromDate), Session(strSessionToDate), Session(strSessionSerialNoName), Session(strSessionEventIDs), CChar(Session(strSessionSortBy)), CChar(Session(strSessionSortAD)), Session(strSessionSearchWords), Session.SessionID.ToString(), lngTop)
                 lngTotalRecords = objSPSDB2Provider.CountJobInfoBySerialNo(Session(strSessionFromDate), Session(strSessionToDate), Session(strSessionSerialNoName), Session(strSessionEventIDs), CChar(Session(strSessionSortBy)), CChar(Session(strSessionSortAD)), Session(strSessionSearchWords), Session.SessionID.ToString())
             End If
+            ' The pager reads the total from view state on a postback that does not bind again.
+            ViewState("TotalRecords") = lngTotalRecords
             ' This flag decides whether the CSV download runs.
             If lngTotalRecords = 0 Then
                 Session(Resources.Resource.NoRecord) = True
@@ -518,8 +520,9 @@ Partial Public Class DisplayPrintStateList
                         ' reads 21-25 after the clipping below. With no records both ends stay 0.
                         c = CInt(ip.ToString) * dgPrintLogList.PageSize
                         tc.HorizontalAlign = HorizontalAlign.Left
-                        ' lngTotalRecords is read while the grid binds, so dgBinding sets it
-                        ' before DataBind.
+                        ' dgBinding keeps the total in view state before DataBind, so a postback
+                        ' that rebuilds the grid from view state shows it too.
+                        lngTotalRecords = CLng(ViewState("TotalRecords"))
                         tc.Text = Resources.Resource.TotalInJapanese + lngTotalRecords.ToString
                         tc.Style.Add("border-right-width", "0")
                         iPgc = c + dgPrintLogList.PageSize

@@ -208,6 +208,8 @@ Public Class DisplayPrintStateTop
                     Response.Redirect("default.aspx?pid=1")
                 End If
             End If
+        Catch ex As System.Threading.ThreadAbortException
+            ' The logoff redirect ended the response: no error.
         Catch ex As Exception
             Dim objCommon As New Common
             lblMsg.Text = objCommon.ErrorException()

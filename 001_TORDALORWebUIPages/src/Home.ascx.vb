@@ -62,9 +62,10 @@ Public Class Home
         Case "2", "3", "6", "7"
           Me.hlApproverMain.Visible = True
           Me.blApprover.Visible = True
-          ' The manage-printer link is added only when the limitation setting is on. Its value is
-          ' set after Add because Add uses the text as the value.
-          If (ReadLimitationConfigFile.LUPKeyValue = True) Then 'if LUP is true, ADD/UPDATE linkbutton to approver
+          ' The manage-printer link is added only when the limitation setting is on, and only on the
+          ' first load: view state keeps it on a postback. Its value is set after Add because Add
+          ' uses the text as the value.
+          If (ReadLimitationConfigFile.LUPKeyValue = True) And Not Page.IsPostBack Then 'if LUP is true, ADD/UPDATE linkbutton to approver
             blApprover.Items.Add(Resources.Resource.LinkManagePrinter)
             blApprover.Items.FindByText(Resources.Resource.LinkManagePrinter).Value = "default.aspx?pid=65"
           End If
@@ -77,11 +78,11 @@ Public Class Home
         Case "1", "3", "5", "7"
           Me.hlAdminMain.Visible = True
           Me.blAdmin.Visible = True
-          If (ReadLimitationConfigFile.LUPKeyValue = True) Then 'if LUP is true, ADD/UPDATE linkbutton to admin
+          If (ReadLimitationConfigFile.LUPKeyValue = True) And Not Page.IsPostBack Then 'if LUP is true, ADD/UPDATE linkbutton to admin
             blAdmin.Items.Add(Resources.Resource.LinkManagePrinter)
             blAdmin.Items.FindByText(Resources.Resource.LinkManagePrinter).Value = "default.aspx?pid=65"
           End If
-          If (ReadConfigFile.LDAPAuthKeyValue = True) Then 'If LDAP is true, ADD/UPDATE linkbutton to admin
+          If (ReadConfigFile.LDAPAuthKeyValue = True) And Not Page.IsPostBack Then 'If LDAP is true, ADD/UPDATE linkbutton to admin
             blAdmin.Items.Add(Resources.Resource.LinkLDAPSettings)
             blAdmin.Items.FindByText(Resources.Resource.LinkLDAPSettings).Value = "default.aspx?pid=66"
           End If
@@ -91,17 +92,19 @@ Public Class Home
       End Select
 
       ' Run mode 1 appends the logging label and 2 the limitation label. Any other value leaves
-      ' lblMode unchanged.
-      Select Case LimitationOfPrintingKeys.ReadKey(Resources.Resource.RunModeKeyName)
-        Case 1
-          lblMode.Text += Resources.Resource.LoggingModeLabel()
-        Case 2
-          lblMode.Text += Resources.Resource.LimitationModeLabel()
-      End Select
+      ' lblMode unchanged. On a postback view state already holds the label's text.
+      If Not Page.IsPostBack Then
+        Select Case LimitationOfPrintingKeys.ReadKey(Resources.Resource.RunModeKeyName)
+          Case 1
+            lblMode.Text += Resources.Resource.LoggingModeLabel()
+          Case 2
+            lblMode.Text += Resources.Resource.LimitationModeLabel()
+        End Select
+      End If
 
       ' Role "0" or blank matches none of the cases above, so every menu stays hidden and this
-      ' warning is the only hint.
-      If (xRoleName = "0" Or xRoleName.ToString().Trim().Length = 0) Then
+      ' warning is the only hint. A missing or empty role converts to the null character.
+      If (xRoleName = "0" Or xRoleName.ToString().Trim(ControlChars.NullChar, " "c).Length = 0) Then
         lblM3.Text = Resources.Resource.WARNING01()
       End If
 

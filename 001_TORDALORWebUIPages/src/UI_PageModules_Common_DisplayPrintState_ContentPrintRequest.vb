@@ -125,12 +125,12 @@ Public Class UI_PageModules_Common_DisplayPrintState_ContentPrintRequest
 
                 lblUserName.Text = Server.HtmlEncode(cmCommon.BreakStr_Old(jiJobInfo.UserName, 50))
                 lblComputerName.Text = Server.HtmlEncode(cmCommon.BreakStr_Old(jiJobInfo.ComputerName, 50))
-                lblIPAddress.Text = jiJobInfo.IPAddress
-                lblHostname.Text = jiJobInfo.Hostname
-                lblMacAddress.Text = jiJobInfo.MACAddress
-                lblStartTime.Text = jiJobInfo.StartTime
+                lblIPAddress.Text = Server.HtmlEncode(jiJobInfo.IPAddress)
+                lblHostname.Text = Server.HtmlEncode(jiJobInfo.Hostname)
+                lblMacAddress.Text = Server.HtmlEncode(jiJobInfo.MACAddress)
+                lblStartTime.Text = Server.HtmlEncode(jiJobInfo.StartTime)
                 If jiJobInfo.EndTime.Trim <> "0000/00/00 00:00:00" Then
-                    lblEndTime.Text = jiJobInfo.EndTime
+                    lblEndTime.Text = Server.HtmlEncode(jiJobInfo.EndTime)
                 Else
                     lblEndTime.Text = ""
                 End If
@@ -147,12 +147,12 @@ Public Class UI_PageModules_Common_DisplayPrintState_ContentPrintRequest
                 If jiJobInfo.EventID = 101 Or jiJobInfo.EventID = 102 Then
                     lblPaperName.Text = ""
                 Else
-                    lblPaperName.Text = jiJobInfo.PaperName
+                    lblPaperName.Text = Server.HtmlEncode(jiJobInfo.PaperName)
                 End If
                 If jiJobInfo.EventID = 101 Or jiJobInfo.EventID = 102 Then
                     lblPaperSize.Text = ""
                 Else
-                    lblPaperSize.Text = jiJobInfo.PaperSize
+                    lblPaperSize.Text = Server.HtmlEncode(jiJobInfo.PaperSize)
                 End If
                 If jiJobInfo.EventID = 101 Or jiJobInfo.EventID = 102 Then
                     lblColor.Text = ""
@@ -189,9 +189,9 @@ Public Class UI_PageModules_Common_DisplayPrintState_ContentPrintRequest
                     End If
                 End If
                 lblPrinterName.Text = Server.HtmlEncode(cmCommon.BreakStr(jiJobInfo.PrinterName, 50))
-                lblPortName.Text = jiJobInfo.PortName
+                lblPortName.Text = Server.HtmlEncode(jiJobInfo.PortName)
                 lblApplication.Text = Server.HtmlEncode(jiJobInfo.Application)
-                lblOS.Text = jiJobInfo.OS
+                lblOS.Text = Server.HtmlEncode(jiJobInfo.OS)
                 If jiJobInfo.EventID = 101 Or jiJobInfo.EventID = 102 Then
                     lblHeader.Text = ""
                 Else
@@ -228,8 +228,8 @@ Public Class UI_PageModules_Common_DisplayPrintState_ContentPrintRequest
                 lblTotalPages.Text = jiJobInfo.PagesCurrent
                 lblApproverName.Text = Server.HtmlEncode(cmCommon.BreakStr_Old(jiJobInfo.ApproverName, 50))
                 lblDescription.Text = Server.HtmlEncode(jiJobInfo.Description)
-                lblClientVersion.Text = jiJobInfo.SoftwareVersion
-                lblSettingVersion.Text = jiJobInfo.SettingVersion
+                lblClientVersion.Text = Server.HtmlEncode(jiJobInfo.SoftwareVersion)
+                lblSettingVersion.Text = Server.HtmlEncode(jiJobInfo.SettingVersion)
                 If jiJobInfo.LocalLog = "0" Then
                     lblLocalLog.Text = Resource.NoLocalLog
                 ElseIf jiJobInfo.LocalLog = "1" Then

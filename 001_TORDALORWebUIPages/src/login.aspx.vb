@@ -233,7 +233,8 @@ Partial Public Class login
                 EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5211, "1", "Username: " & txtUserName.Text, "btnStart_Click()", EventLogEntryType.Information, 5211)
             End If
         Catch ex As Exception
-
+            ' btnStart_Click reports and logs it.
+            Throw
         End Try
 
     End Sub

@@ -28,9 +28,9 @@ Public Class AdminSetENVUpdated
             Case "1", "3", "5", "7"
 
             Case Else
-                ' False lets the page lifecycle finish instead of aborting the request; the
-                ' browser still follows the redirect.
-                Response.Redirect("default.aspx?pid=1", False)
+                ' True ends the response here, so no handler of the panel runs and nothing of it
+                ' is rendered.
+                Response.Redirect("default.aspx?pid=1", True)
 
         End Select
 

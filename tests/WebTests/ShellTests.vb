@@ -9,6 +9,24 @@ Public Class ShellTests
         Assert.Contains("1.1.2.0", b.Html)                            ' version
         Assert.Contains(CStr(Db.Exec("SELECT webcontact FROM syssetting")), b.Html)
         Assert.Contains(Resources.Resource.LoggingModeLabel, b.Html)
+        Dim printerLinks = Function() b.Html.Split({"pid=65"}, StringSplitOptions.None).Length
+        Dim before = printerLinks()
+        b.Submit("postback")                                          ' a postback adds no second menu link
+        Assert.Equal(before, printerLinks())
+    End Sub
+
+    <Fact>
+    Public Sub AdminPagesSendOtherRolesOnlyTheRedirect()
+        Dim serial = "sh" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Db.Exec("INSERT INTO users (serialno, username, password, role) VALUES (@p0, @p0, 'pw1', '4')", serial)
+        Dim b As New Browser
+        b.Login(serial, "pw1")
+        b.Open("default.aspx?pid=612", follow:=False)
+        Assert.DoesNotContain("環境設定を変更しました", b.Html)
+        b.Open("default.aspx?pid=662&Connection=NG", follow:=False)
+        Assert.DoesNotContain("LDAP サーバーとの接続に失敗しました", b.Html)
+        b.Open("default.aspx?pid=662")                                ' followed, the redirect leads home
+        Assert.EndsWith("pid=1", b.Url.ToString())
     End Sub
 
     <Fact>

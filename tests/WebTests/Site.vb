@@ -14,9 +14,10 @@ Public Class Browser
     Public Url As Uri
     Public Disposition As String
 
-    Public Function Open(path As String, Optional body As String = Nothing, Optional type As String = "application/x-www-form-urlencoded") As String
+    Public Function Open(path As String, Optional body As String = Nothing, Optional type As String = "application/x-www-form-urlencoded", Optional follow As Boolean = True) As String
         Dim req = CType(WebRequest.Create(New Uri(New Uri(BaseUrl), path)), HttpWebRequest)
         req.CookieContainer = cookies
+        req.AllowAutoRedirect = follow
         If body IsNot Nothing Then
             req.Method = "POST"
             req.ContentType = type

@@ -98,6 +98,7 @@ Public Class UserAreaTests
         Dim j1 = NewJob(serial, "00:00:01", 1, "say ""hi"", bye", 3), j2 = NewJob(serial, "00:00:02", 101, "second", 0)
         Dim b = SignIn(serial)
         Search(b)
+        Dim listed = b.Html, listedAt = b.Url
         Dim rows = $"""{j2}"",""直接印刷拒否"",""{Today} 00:00:02"",""n{serial}"",""second"",""0"",""100""" & vbCrLf &
                    $"""{j1}"",""印刷要求"",""{Today} 00:00:01"",""n{serial}"",""say """"hi"""", bye"",""3"",""103""" & vbCrLf
         b.Submit("btnDownloadCSV")
@@ -111,6 +112,10 @@ Public Class UserAreaTests
         b.Submit("btnDownloadCSV")
         Assert.Null(b.Disposition)
         Assert.Contains(Resources.Resource.ERROR07, b.Html)
+        b.Html = listed : b.Url = listedAt                            ' the earlier list, sent again: its pager keeps the total
+        b.Submit("btnDownloadCSV")
+        Assert.Contains(Resources.Resource.ERROR07, b.Html)
+        Assert.Contains("全 2 件中 1-2 件を表示", b.Html)
     End Sub
 
     <Fact>
@@ -119,16 +124,16 @@ Public Class UserAreaTests
         Dim id = CInt(Db.Exec("INSERT INTO jobinfo (userserialno, username, approvername, description, computername, ipaddress, hostname, macaddress," &
             " starttime, eventtime, endtime, documentname, pages, pagescurrent, papername, papersize, color, duplex, copies, printername, portname," &
             " application, os, header, footer, watermark, eventid, softwareversion, settingversion, locallog) VALUES (@p0, 'n' || @p0, 'boss', 'a <b>', 'PC1'," &
-            " '10.0.0.1', 'host1', 'AA-BB', @p1, @p2, '0000/00/00 00:00:00', 'report.doc', 4, 44, 'A4 paper', 'A4', '1', '3', 2, 'PRN1', 'LPT1'," &
+            " '10.0.0.1', 'host<b>1', 'AA-BB', @p1, @p2, '0000/00/00 00:00:00', 'report.doc', 4, 44, 'A4 <i>paper', 'A4', '1', '3', 2, 'PRN1', 'LPT<1>'," &
             " 'Word', 'Windows', '1', '0', '1', 1, '2.0', '7', '0') RETURNING jobid", serial, Today & " 09:10:11", Today & " 09:10:12"))
         Dim rejected = NewJob(serial, "09:00:00", 101, "no", 6)
         Dim b = SignIn(serial)
         Search(b)
         b.Open(WebUtility.HtmlDecode(Regex.Match(b.Html, "href=""(default.aspx\?pid=412&amp;JobID=" & id & ")""").Groups(1).Value))
         Dim expected = {"lblJobID", CStr(id), "lblEventState", "印刷要求", "lblEventDay", Today, "lblEventTime", "09:10:12", "lblUserName", "n" & serial,
-            "lblComputerName", "PC1", "lblIPAddress", "10.0.0.1", "lblHostname", "host1", "lblMacAddress", "AA-BB", "lblStartTime", Today & " 09:10:11",
-            "lblEndTime", "", "lblDocumentName", "report.doc", "lblPages", "4", "lblPaperName", "A4 paper", "lblPaperSize", "A4", "lblColor", "モノクロ",
-            "lblDuplex", "両面 (短辺とじ)", "lblCopies", "2", "lblPrinterName", "PRN1", "lblPortName", "LPT1", "lblApplication", "Word", "lblOS", "Windows",
+            "lblComputerName", "PC1", "lblIPAddress", "10.0.0.1", "lblHostname", "host<b>1", "lblMacAddress", "AA-BB", "lblStartTime", Today & " 09:10:11",
+            "lblEndTime", "", "lblDocumentName", "report.doc", "lblPages", "4", "lblPaperName", "A4 <i>paper", "lblPaperSize", "A4", "lblColor", "モノクロ",
+            "lblDuplex", "両面 (短辺とじ)", "lblCopies", "2", "lblPrinterName", "PRN1", "lblPortName", "LPT<1>", "lblApplication", "Word", "lblOS", "Windows",
             "lblHeader", "あり", "lblFooter", "なし", "lblWaterMark", "あり", "lblTotalPages", "44", "lblApproverName", "boss", "lblDescription", "a <b>",
             "lblClientVersion", "2.0", "lblSettingVersion", "7", "lblLocalLog", "なし", "lblMsg", ""}
         For i = 0 To expected.Length - 1 Step 2
@@ -147,6 +152,7 @@ Public Class UserAreaTests
         Dim b = SignIn(serial)
         b.Open("default.aspx?pid=42")
         Assert.Contains("txtPwd", b.Html)
+        Assert.DoesNotContain("pw1", b.Html)                            ' the password is not sent to the browser
         b.Submit("cmdChange")                                           ' nothing changed: the screen again
         Assert.EndsWith("pid=42", b.Url.ToString())
         b.Submit("cmdChange", "txtPwd", "pw2")
