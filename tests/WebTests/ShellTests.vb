@@ -9,7 +9,7 @@ Public Class ShellTests
         Assert.Contains("1.1.2.0", b.Html)                            ' version
         Assert.Contains(CStr(Db.Exec("SELECT webcontact FROM syssetting")), b.Html)
         Assert.Contains(Resources.Resource.LoggingModeLabel, b.Html)
-        Dim printerLinks = Function() b.Html.Split({"pid=65"}, StringSplitOptions.None).Length
+        Dim printerLinks = Function() b.Html.Split({Resources.Resource.LinkManagePrinter}, StringSplitOptions.None).Length
         Dim before = printerLinks()
         b.Submit("postback")                                          ' a postback adds no second menu link
         Assert.Equal(before, printerLinks())
