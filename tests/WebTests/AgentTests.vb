@@ -58,6 +58,14 @@ Public Class AgentTests
         b.Submit("btnView")
         Assert.Contains("pid=411", b.Url.ToString())
         Assert.Contains(doc, b.Html)
+        ' Fields in another order, and one the page does not know, are read all the same (the request hung).
+        r = Post("JobInfo", Job("Logging mode", user, 2, "b" & doc).Replace("<LCJobID>0</LCJobID>", "").Replace("</EventID>", "</EventID><LCJobID>0</LCJobID><Agent>x</Agent>"))
+        Assert.Equal("10", V(r, "UserInfo/PagesCurrent"))
+        Assert.Equal(1L, Db.Exec("SELECT count(*) FROM jobinfo WHERE documentname = @p0 AND pages = 2", "b" & doc))
+        ' A page count that is no number: the job is not stored, but the agent still gets a reply.
+        r = Post("JobInfo", Job("Logging mode", user, 1, "c" & doc).Replace("<Pages>1</Pages>", "<Pages>one</Pages>"))
+        Assert.Equal("1", V(r, "RunMode/Server"))
+        Assert.Equal(0L, Db.Exec("SELECT count(*) FROM jobinfo WHERE documentname = @p0", "c" & doc))
     End Sub
 
     <Fact>
@@ -134,6 +142,9 @@ Public Class AgentTests
             Assert.Equal("20070702.10", V(r, "QuerySetting/Version/New"))
             Assert.Equal("UUS/20070702.10/", V(r, "QuerySetting/URL"))
             Assert.Equal("SETTING.XML", V(r, "QuerySetting/FileList"))
+            For Each current In {"", "2007"}        ' an agent with no version yet, or a shorter one
+                Assert.Equal("1", V(Post("QuerySetting", Query("Setting", current)), "QuerySetting/NeedsToUpdate"))
+            Next
             Assert.Equal("0", V(Post("QuerySetting", Query("Setting", "20070702.10")), "QuerySetting/NeedsToUpdate"))
         Finally
             IO.Directory.Delete(IO.Path.Combine(SiteConfig.Root, "UUS"), True)

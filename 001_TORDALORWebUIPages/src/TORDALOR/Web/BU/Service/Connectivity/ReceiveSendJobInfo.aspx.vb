@@ -177,7 +177,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                 objTraceOperator.ExportMethodInfo()
 
             Catch exp As Exception
-                EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, 1, "JobInfo. IPAddress: " & objJobInfo.IPAddress, "ReadXMLReader()", EventLogEntryType.Warning, 5101)
+                EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, 1, "JobInfo. IPAddress: " & If(objJobInfo Is Nothing, "", objJobInfo.IPAddress), "ReadXMLReader()", EventLogEntryType.Warning, 5101)
                 objTraceOperator.InException = True
                 objTraceOperator.AddEndDateTime(Now)
                 objTraceOperator.ExportMethodInfo()
@@ -630,10 +630,12 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                 Dim objCommon As New TORDALOR.Web.Components.BU.Common.Common
                 Dim objFormatDateTime As New TORDALOR.Web.Components.BU.Common.FormatDateTime()
                 Dim strValue As String
+                Dim strName As String = ""
 
                 While (objXMLReader.Name.ToLower <> "jobinfo") Or (objXMLReader.IsStartElement)
 
                     If objXMLReader.IsStartElement Then
+                        strName = objXMLReader.Name
 
 
                         If objXMLReader.Name = "LCJobID" Then
@@ -844,8 +846,10 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                         End If
                     End If
 
-                    If objXMLReader.IsStartElement Then
-                        objXMLReader.Read()
+                    ' An element no check above has read (an unlisted field) is skipped whole; a field
+                    ' that comes before its check's turn is read on the next pass.
+                    If objXMLReader.IsStartElement AndAlso objXMLReader.Name = strName Then
+                        objXMLReader.Skip()
                     End If
                 End While
 
