@@ -44,7 +44,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                 ' An exception before this line leaves the response without any XML.
                 Call ResponseUUS()
             Catch ex As Exception
-
+                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 3, ex.Message, "Page_Load()", EventLogEntryType.Error, 5004)
             End Try
         End If
     End Sub
@@ -215,6 +215,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                 Response.Write(sw.ToString())
             End Using
         Catch ex As Exception
+            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 3, ex.Message, "ResponseUUS()", EventLogEntryType.Error, 5004)
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)
             objTrace.ExportMethodInfo()
@@ -240,10 +241,10 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
             Return False
         End If
 
-        ' Both versions need at least 8 characters here. A shorter or missing current version
-        ' makes Substring throw, and the Catch in ResponseUUS then drops the whole reply.
-        Dim strCurrentYear As String = strUUSCurrent.Substring(0, 8)
-        Dim strNewYear As String = strUUSNew.Substring(0, 8)
+        ' Left takes what there is of the first 8 characters, so a missing or shorter version is
+        ' compared as text too, and a missing one is older than any new version.
+        Dim strCurrentYear As String = Left(strUUSCurrent, 8)
+        Dim strNewYear As String = Left(strUUSNew, 8)
         ' The first 8 characters are compared as text, one character at a time, so they only order
         ' correctly when both have the same width. Character 8 is skipped as a separator, and the
         ' rest is read as a whole number. For example, current "00010002.9" against new
@@ -291,9 +292,9 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
         Dim strMaxVersionPath As String = strServerPath & strUUSVersionFileName
         objTrace.AddVariable("strServerPath", Replace(strServerPath, "/", "\"))
         objTrace.AddVariable("strMaxVersionPath", Replace(strMaxVersionPath, "/", "\"))
+        Dim objXmlTextReader As System.Xml.XmlTextReader = Nothing
         Try
             If (System.IO.File.Exists(strMaxVersionPath)) Then
-                Dim objXmlTextReader As System.Xml.XmlTextReader
                 objXmlTextReader = New System.Xml.XmlTextReader(strMaxVersionPath)
                 objXmlTextReader.WhitespaceHandling = Xml.WhitespaceHandling.None
                 ' Keeps the reader from fetching any external DTD or entity named in the version
@@ -333,6 +334,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                                         'EventLog will be written in the event when UUS has Max Version, but don't download(Don't have file)
                                         If indexFile = 0 Then
                                             Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, 5, "File Names: " & Resources.Resource.UUSFileName & ", " & Resources.Resource.WMPFileName, "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
+                                            objXmlTextReader.Close()
                                             Exit Sub
                                         End If
                                     End If
@@ -363,6 +365,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
         Catch ex As Exception
             'EventLog will be written in the event when error in reading MaxVersion File
             Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, 2, "File Name: " & Replace(strMaxVersionPath, "/", "\"), "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
+            If Not objXmlTextReader Is Nothing Then objXmlTextReader.Close()
             'Assign exception will be true
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)
