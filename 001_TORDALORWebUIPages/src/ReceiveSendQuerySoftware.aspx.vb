@@ -45,6 +45,12 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
                 End If
                 ResponseQuerySoftware()
             Catch ex As Exception
+                TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry( _
+                        Resources.Resource.EventLogMessage5004, _
+                        TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, _
+                        ex.Message, "Page_Load()", _
+                        EventLogEntryType.Error, _
+                        5004)
             End Try
         End If
     End Sub
@@ -114,9 +120,10 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
         objTrace.AddStartDateTime(Now)
         objTrace.AddVariable("strServerPath", Replace(strASUFullPath, "/", "\"))
         objTrace.AddVariable("strMaxVersionPath", Replace(strASUVersionPath, "/", "\"))
+        Dim xmlRdr As XmlTextReader = Nothing
         Try
             If IO.File.Exists(strASUVersionPath) Then
-                Dim xmlRdr As New XmlTextReader(strASUVersionPath)
+                xmlRdr = New XmlTextReader(strASUVersionPath)
                 xmlRdr.WhitespaceHandling = WhitespaceHandling.None
                 xmlRdr.XmlResolver = Nothing
                 Do While Not xmlRdr.EOF
@@ -146,6 +153,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
                                         "Folder Name: " & Replace(strFolder, "/", "\"), "ReadMaxVersionFile()", _
                                         EventLogEntryType.Error, _
                                         5003)                       'W170 - 26 Jun 2007.
+                                    xmlRdr.Close()
                                     Exit Sub
                                 End If
                                 Exit Do
@@ -175,6 +183,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
                                 "File Name: " & Replace(strASUVersionPath, "/", "\"), "ReadMaxVersionFile()", _
                                 EventLogEntryType.Error, _
                                 5003)                       'W170 - 26 Jun 2007.
+            If Not xmlRdr Is Nothing Then xmlRdr.Close()
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)
             objTrace.ExportMethodInfo()
@@ -278,6 +287,8 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
             cur = strASUCurrent.Split("."c)
             Dim nw(strASUNew.Length) As String
             nw = strASUNew.Split("."c)
+            ' A current version with fewer parts is compared with its missing parts as 0.
+            If cur.Length < nw.Length Then ReDim Preserve cur(nw.Length - 1)
             For i As Integer = 0 To cur.Length - 1
                 If Convert.ToUInt32(cur(i)) > Convert.ToUInt32(nw(i)) Then
                     retVal = False

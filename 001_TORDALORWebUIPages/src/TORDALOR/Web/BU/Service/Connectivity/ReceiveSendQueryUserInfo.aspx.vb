@@ -32,6 +32,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                     End If
                     ResponseUserInfo()
                 Catch ex As Exception
+                    TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, ex.Message, "Page_Load()", EventLogEntryType.Error, 5004)
                 End Try
             End If
         End Sub ' Page_Load
@@ -57,6 +58,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                     intClientMode = 2
                 End If
             Catch ex As Exception
+                TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, "UserInfo. IPAddress: " & Request.UserHostAddress, "ReadXMLReader()", EventLogEntryType.Warning, 5101)
             End Try
         End Sub ' ReadXMLReader
 
@@ -155,6 +157,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                     Response.Write(sWriter.ToString)
                 End Using
             Catch ex As Exception
+                TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, ex.Message, "ResponseUserInfo()", EventLogEntryType.Error, 5004)
             End Try
         End Sub ' ResponseUserInfo
 
