@@ -393,10 +393,11 @@ Public Class AdminSetENVConfirm
                     ' Stop thread if it is running
 
                     Try
-                        ' threadObj is shared by all requests. It is aborted only while it is in
-                        ' WaitSleepJoin.
-                        If (Not (global_asax.threadObj) Is Nothing) AndAlso global_asax.threadObj.ThreadState = ThreadState.WaitSleepJoin Then
+                        ' threadObj is shared by all requests. A worker still alive, sleeping or
+                        ' in a pass, is aborted and waited for, so two workers never run at once.
+                        If (Not (global_asax.threadObj) Is Nothing) AndAlso global_asax.threadObj.IsAlive Then
                             global_asax.threadObj.Abort()
+                            global_asax.threadObj.Join()
                         End If
 
 

@@ -75,6 +75,7 @@ Public Class global_asax
             End If
 
         Catch ex As Exception
+            Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 1, ex.Message.ToString(), "Application_Start()", EventLogEntryType.Error, 5004)
         End Try
 
     End Sub
@@ -111,17 +112,23 @@ Public Class global_asax
 
     Public Shared Sub ThreadFunc()
         Try
-            ' The Try wraps the whole loop, so any exception ends the reset thread until the
-            ' application starts again.
+            ' An exception in a pass is logged and the pass is tried again at the next whole
+            ' minute, so a temporary database error does not end the reset thread. Only an
+            ' abort (AdminSetENVConfirm) ends it.
             While (1)
-                If (BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.CheckResetTime(SESSIONTHREAD)) Then
-                    BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.LimitationResetSysSetting(SESSIONTHREAD)
-                    BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.LimitationResetUsers(SESSIONTHREAD)
-                    'Record event log 
-                    BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5208, 1, "Reset Users table", "ThreadFunc()", EventLogEntryType.Information, 5208)
-                    BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, 1, "Reset SysSetting table", "ThreadFunc()", EventLogEntryType.Information, 5209)
-                End If
-                dblTimeSleep = BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.GetResetTimeInterval(SESSIONTHREAD)
+                Try
+                    If (BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.CheckResetTime(SESSIONTHREAD)) Then
+                        BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.LimitationResetSysSetting(SESSIONTHREAD)
+                        BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.LimitationResetUsers(SESSIONTHREAD)
+                        'Record event log 
+                        BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5208, 1, "Reset Users table", "ThreadFunc()", EventLogEntryType.Information, 5208)
+                        BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, 1, "Reset SysSetting table", "ThreadFunc()", EventLogEntryType.Information, 5209)
+                    End If
+                    dblTimeSleep = BU.LimitationOfPrintingManagement.LimitationOfPrintingOperator.GetResetTimeInterval(SESSIONTHREAD)
+                Catch ex As Exception When Not TypeOf ex Is ThreadAbortException
+                    BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 1, ex.Message.ToString(), "ThreadFunc()", EventLogEntryType.Error, 5004)
+                    dblTimeSleep = CalculateSleepTime()
+                End Try
                 ' The interval is read again on every pass, so a changed setting applies from the
                 ' next cycle; Sleep takes the value as milliseconds.
                 Thread.Sleep(dblTimeSleep)
