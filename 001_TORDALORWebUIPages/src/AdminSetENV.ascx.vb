@@ -344,7 +344,7 @@ Public Class AdminSetENV
     ''' Returns True when the limitation settings on the form differ from the stored ones, and as a
     ''' side effect fills the fields above with the new values for btnSend_Click. Returns False
     ''' without filling them when the limitation key is off in the config file or the limitation
-    ''' stays disabled. Any exception, such as a non-numeric interval box, also gives False.
+    ''' stays disabled. An exception, such as a non-numeric interval box, reaches btnSend_Click.
     ''' </summary>
     Private Function CompareLimitationSettings() As Boolean
         Try
@@ -549,7 +549,8 @@ Public Class AdminSetENV
             End If
             Return limitationModified
         Catch ex As Exception
-
+            ' Passed on to btnSend_Click, which shows the error and logs it.
+            Throw
         End Try
     End Function
 End Class

@@ -85,6 +85,8 @@ Public Class AdminSettingsTests
                 Db.Exec("SELECT concat_ws('|', limitationenabled, resettype, resetinterval, resettime, to_char(resetdatetime, 'YYYY/MM/DD HH24:MI')) FROM syssetting"))
             b.Open("default.aspx?pid=61")
             Assert.Contains(nextReset.ToString("yyyy/MM/dd HH:mm", Inv), b.Html)
+            b.Submit("btnSend", "Interval3", "")                          ' interval box emptied: an error, not "unchanged"
+            Assert.Contains(Resources.Resource.ERROR11, b.Html)
 
             ' A reset that has passed: saving again restarts the thread, which starts the new period at once.
             Db.Exec("UPDATE syssetting SET resetdatetime = @p0", MonthEnd(nextReset.AddMonths(-2)))
@@ -97,7 +99,28 @@ Public Class AdminSettingsTests
             Next
             Assert.Equal(0, CInt(Db.Exec("SELECT pageslimitprinted FROM users WHERE serialno = @p0", serial)))
             Assert.Equal(nextReset, CDate(Db.Exec("SELECT resetdatetime FROM syssetting")))
+
+            ' A database error in a pass (the users' reset refused once) does not end the thread: it tries again.
+            Dim refused = Logged("reset refused")
+            Db.Exec("UPDATE users SET pageslimitprinted = 5 WHERE serialno = @p0", serial)
+            Db.Exec("CREATE FUNCTION t_refuse() RETURNS trigger LANGUAGE plpgsql AS 'BEGIN RAISE EXCEPTION ''reset refused''; END';" &
+                    "CREATE TRIGGER t_refuse BEFORE UPDATE ON users FOR EACH STATEMENT EXECUTE FUNCTION t_refuse()")
+            Db.Exec("UPDATE syssetting SET resetdatetime = @p0", MonthEnd(nextReset.AddMonths(-2)))
+            b.Open("default.aspx?pid=61")
+            b.Submit("btnSend", "txtWebContact", "refused " & serial)
+            b.Submit("btnHai")
+            For i = 1 To 20
+                If Logged("reset refused") > refused Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Db.Exec("DROP TRIGGER t_refuse ON users; DROP FUNCTION t_refuse(); UPDATE syssetting SET resetdatetime = @p0", MonthEnd(nextReset.AddMonths(-2)))
+            For i = 1 To 70
+                If CInt(Db.Exec("SELECT pageslimitprinted FROM users WHERE serialno = @p0", serial)) = 0 Then Exit For
+                Threading.Thread.Sleep(1000)
+            Next
+            Assert.Equal(0, CInt(Db.Exec("SELECT pageslimitprinted FROM users WHERE serialno = @p0", serial)))
         Finally
+            Db.Exec("DROP TRIGGER IF EXISTS t_refuse ON users; DROP FUNCTION IF EXISTS t_refuse()")
             RestoreSettings(saved)
             SiteConfig.Configure("LOP=OFF")
         End Try
