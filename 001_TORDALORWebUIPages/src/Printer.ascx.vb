@@ -75,7 +75,9 @@ Public Class UI_PageModules_Admin_Printer
             End If
 
         Catch ex As Exception
-
+            Dim objCommon As New Components.BU.Common.Common
+            lblErrorMsg.Text = objCommon.ErrorException
+            Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 1, ex.Message.ToString(), "Page_Load()", EventLogEntryType.Error, 5004)
         End Try
     End Sub
 
@@ -164,7 +166,9 @@ Public Class UI_PageModules_Admin_Printer
             dgPrinter.DataBind()
 
         Catch ex As Exception
-
+            Dim objCommon As New Components.BU.Common.Common
+            lblErrorMsg.Text = objCommon.ErrorException
+            Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 2, ex.Message.ToString(), "dbBinding()", EventLogEntryType.Error, 5004)
         End Try
 
 
@@ -205,12 +209,18 @@ Public Class UI_PageModules_Admin_Printer
             GetSelectedPrinters()
 
             'Update will return false if cannot update the record
-            PrinterOperator.UpdatePrinters(strOldPrinters, strNewPrinters, blnSelectedPrint, blnSelectedLimitation, Session.SessionID)
+            If Not PrinterOperator.UpdatePrinters(strOldPrinters, strNewPrinters, blnSelectedPrint, blnSelectedLimitation, Session.SessionID) Then
+                Dim objCommon As New Components.BU.Common.Common
+                lblErrorMsg.Text = objCommon.ErrorException
+                Exit Sub
+            End If
             ' Redirecting to pid 65 reloads this section with a fresh bind, so the grid shows the
             ' saved names.
             Response.Redirect("default.aspx?pid=65", False)
         Catch ex As Exception
-
+            Dim objCommon As New Components.BU.Common.Common
+            lblErrorMsg.Text = objCommon.ErrorException
+            Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 3, ex.Message.ToString(), "btnSave_Click()", EventLogEntryType.Error, 5004)
         End Try
 
     End Sub
@@ -248,7 +258,8 @@ Public Class UI_PageModules_Admin_Printer
 
             Next
         Catch ex As Exception
-
+            ' Passed on to btnSave_Click, so that nothing is saved from a partly read grid.
+            Throw
         End Try
     End Sub
 
@@ -280,6 +291,8 @@ Public Class UI_PageModules_Admin_Printer
                     Dim cell0 As TableCell = e.Item.Controls(0)
                     cell.HorizontalAlign = HorizontalAlign.Left
                     cell.Text = Resources.Resource.TotalInJapanese
+                    ' A postback rebuilds the pager from view state before any bind sets the count.
+                    If intTotalPrinters = 0 Then intTotalPrinters = PrinterOperator.GetPrinters(Session.SessionID).Tables(0).Rows.Count
                     cell.Text += intTotalPrinters.ToString()
                     cell.Style.Add("border-right-width", "0")
 
@@ -339,7 +352,9 @@ Public Class UI_PageModules_Admin_Printer
                 lblErrorMsg.ForeColor = Drawing.Color.Red
             End If
         Catch ex As Exception
-
+            Dim objCommon As New Components.BU.Common.Common
+            lblErrorMsg.Text = objCommon.ErrorException
+            Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 4, ex.Message.ToString(), "btnAdd_Click()", EventLogEntryType.Error, 5004)
         End Try
     End Sub
 
@@ -362,10 +377,10 @@ Public Class UI_PageModules_Admin_Printer
             If Not HasManageRole() Then
                 Exit Sub
             End If
-            ' This deletes by the name currently in the row's text box, which is the edited text
-            ' if the user changed it, not the stored Value attribute.
+            ' This deletes by the stored name in the row's Value attribute, not by the text box,
+            ' which holds the edited text if the user changed it.
             Dim txt As TextBox = e.Item.FindControl("PrinterName")
-            Dim PrinterName As String = txt.Text
+            Dim PrinterName As String = txt.Attributes("Value")
             PrinterOperator.DeletePrinter(PrinterName, Session.SessionID)
             Response.Redirect("default.aspx?pid=65", False)
         Catch ex As Exception

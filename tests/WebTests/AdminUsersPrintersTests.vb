@@ -94,13 +94,16 @@ Public Class AdminUsersPrintersTests
 
     <Fact>
     Public Sub AdminRenamesAPrinterAndSetsItsFlags()
-        Dim name = NewPrinter("ren", True, False)
+        Dim name = NewPrinter("ren", True, False), taken = NewPrinter("ren", True, False)
         Dim b = AdminAt("default.aspx?pid=65")
         Dim row = RowOf(b, name)
         b.Submit("btnSave", row & "PrinterName", name & "x", row & "chkPrintable", Nothing, row & "chkLimitation", "on")
         Assert.EndsWith("pid=65", b.Url.ToString())
         Assert.Equal("false,true", Flags(name & "x"))
         Assert.Null(Flags(name))
+        b.Submit("btnSave", RowOf(b, name & "x") & "PrinterName", taken)  ' a name in use: the save fails and says so
+        Assert.Contains("ERROR11", b.Html)
+        Assert.Equal("false,true", Flags(name & "x"))
     End Sub
 
     <Fact>
