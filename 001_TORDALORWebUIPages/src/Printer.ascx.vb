@@ -159,8 +159,9 @@ Public Class UI_PageModules_Admin_Printer
 
             Dim ds As DataSet = db.GetPrintersWithOrder(sortBy, sortDirection, Session.SessionID.ToString)
             ' The count must be set before DataBind, because ItemCreated builds the pager text
-            ' from it while binding.
+            ' from it while binding; view state keeps it for a postback that does not bind again.
             intTotalPrinters = ds.Tables(0).Rows.Count
+            ViewState("TotalPrinters") = intTotalPrinters
             dgPrinter.DataSource = ds
             idx = 0
             dgPrinter.DataBind()
@@ -292,7 +293,7 @@ Public Class UI_PageModules_Admin_Printer
                     cell.HorizontalAlign = HorizontalAlign.Left
                     cell.Text = Resources.Resource.TotalInJapanese
                     ' A postback rebuilds the pager from view state before any bind sets the count.
-                    If intTotalPrinters = 0 Then intTotalPrinters = PrinterOperator.GetPrinters(Session.SessionID).Tables(0).Rows.Count
+                    intTotalPrinters = CInt(ViewState("TotalPrinters"))
                     cell.Text += intTotalPrinters.ToString()
                     cell.Style.Add("border-right-width", "0")
 
