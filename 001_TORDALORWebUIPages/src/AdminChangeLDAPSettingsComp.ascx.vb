@@ -28,9 +28,12 @@ Public Class UI_PageModules_Admin_AdminChangeLDAPSettingsComp
                                   & "入力した値を確認してもう一度実行してください。"
                     End If
                 Case Else
-                    ' True ends the response here, so nothing of this page runs or is rendered; the
-                    ' ThreadAbortException passes through the empty Catch.
-                    Response.Redirect("default.aspx?pid=1", True)
+                    ' False does not end the response, so the page keeps running; hiding the
+                    ' control keeps its output out, and CompleteRequest skips the remaining
+                    ' pipeline events.
+                    Me.Visible = False
+                    Response.Redirect("default.aspx?pid=1", False)
+                    Context.ApplicationInstance.CompleteRequest()
             End Select
         Catch ex As Exception
         End Try

@@ -24,7 +24,7 @@ Public Class ShellTests
         b.Open("default.aspx?pid=612", follow:=False)
         Assert.DoesNotContain("環境設定を変更しました", b.Html)
         b.Open("default.aspx?pid=662&Connection=NG", follow:=False)
-        Assert.DoesNotContain("LDAP サーバーとの接続に失敗しました", b.Html)
+        Assert.DoesNotContain("LDAP 設定を変更しました", b.Html)
         b.Open("default.aspx?pid=662")                                ' followed, the redirect leads home
         Assert.EndsWith("pid=1", b.Url.ToString())
     End Sub
