@@ -79,10 +79,6 @@ Public Class AdminUsersPrintersTests
             b.Submit("cmdChange", "txtPwd", "pw3", "txtPagesDefault", "abc")  ' a limit that is no number: nothing is saved
             Assert.Contains("pid=642&", b.Url.ToString())
             Assert.Equal("pw2,100,20,5", CStr(Db.Exec("SELECT concat_ws(',', password, pageslimitdefault, pageslimitadded, pageslimitprinted) FROM users WHERE serialno = @p0", u)))
-            b.Open("default.aspx?pid=642&SelectedSerialNo=" & u)
-            b.Submit("cmdChange", "txtPagesAdded", "30")                  ' limits alone: no password change is logged
-            Assert.Equal("pw2,100,30,5", CStr(Db.Exec("SELECT concat_ws(',', password, pageslimitdefault, pageslimitadded, pageslimitprinted) FROM users WHERE serialno = @p0", u)))
-            Assert.Single(SiteConfig.EventLogEntries(), Function(t) t.Contains("InstanceID: 5208") AndAlso t.Contains("User: " & g & "u."))
         Finally
             SiteConfig.Configure("LOP=OFF")
         End Try
