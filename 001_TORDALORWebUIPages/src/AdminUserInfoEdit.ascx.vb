@@ -46,8 +46,6 @@ Partial Public Class AdminUserInfoEdit
             End If
 
 
-        Catch ex As System.Threading.ThreadAbortException
-            ' A redirect that ended the response is no error.
         Catch ex As Exception
             Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 1, ex.Message.ToString, "Page_Load()", EventLogEntryType.Error, 5004)
         End Try
