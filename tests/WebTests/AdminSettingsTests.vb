@@ -1,4 +1,4 @@
-' Admin area (issue 6): environment settings and the limitation reset schedule, print logs, deleting print logs.
+' Admin area: environment settings and the limitation reset schedule, print logs, deleting print logs.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports TORDALOR.Web.Components.BU.LimitationOfPrintingManagement

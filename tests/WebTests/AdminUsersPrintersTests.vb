@@ -1,4 +1,4 @@
-' The admin's user management by group (pids 64, 641, 642, 6421) and printer management (pid 65) (issue 7).
+' The admin's user management by group (pids 64, 641, 642, 6421) and printer management (pid 65).
 Imports System.Data
 Imports System.Net
 Imports System.Text.RegularExpressions

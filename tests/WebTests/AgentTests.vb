@@ -1,4 +1,4 @@
-' The four pages print agents post XML to (issue 9): job reports with print limitation, user counters,
+' The four pages print agents post XML to: job reports with print limitation, user counters,
 ' and the settings (UUS) and software (ASU) update checks.
 Imports System.Xml
 

@@ -1,4 +1,4 @@
-' The approver area (issue 5): print status of one's users (pids 5, 51, 511, 512), the user list (52) and editing a user (521, 522).
+' The approver area: print status of one's users (pids 5, 51, 511, 512), the user list (52) and editing a user (521, 522).
 Imports System.Net
 Imports System.Text.RegularExpressions
 Imports TORDALOR.Web.Components.DataAccess

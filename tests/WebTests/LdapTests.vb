@@ -1,4 +1,4 @@
-' Signing in through LDAP and the admin's LDAP settings, pids 66/661/662 (issue 8), against a slapd of the tests' own.
+' Signing in through LDAP and the admin's LDAP settings, pids 66/661/662, against a slapd of the tests' own.
 Imports System.Diagnostics
 Imports System.Net
 Imports System.Net.Sockets

@@ -1,4 +1,4 @@
-' Sign-out and session time-out (issue 3). Run mode 3 is in ShellTests.
+' Sign-out and session time-out. Run mode 3 is in ShellTests.
 Imports System.Text.RegularExpressions
 
 Public Class ShellJobTests

@@ -1,4 +1,4 @@
-' Signing in, the home page and the shell around it (issues 2 and 3).
+' Signing in, the home page and the shell around it.
 Public Class ShellTests
     <Fact>
     Public Sub AdminSignsInAndSeesTheHomePage()

@@ -1,4 +1,4 @@
-' The user area (issue 4): print status search and list, CSV download, job detail, changing one's password.
+' The user area: print status search and list, CSV download, job detail, changing one's password.
 Imports System.Net
 Imports System.Text.RegularExpressions
 Imports TORDALOR.Web.Components.DataAccess
