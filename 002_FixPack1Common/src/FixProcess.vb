@@ -191,29 +191,29 @@ Public Class FixProcess
     ''' Compares dotted versions part by part as numbers, so "1.2.10" &lt; "1.3" is True and "1.10"
     ''' &lt; "1.9" is False. Equal versions give False.
     ''' </summary>
-    Public Function IsStringSmaller(ByVal strInput1 As String, ByVal strInput2 As String) As Boolean
+    Public Function IsVersionSmaller(ByVal strInput1 As String, ByVal strInput2 As String) As Boolean
         Dim i As Integer
         Try
-            Dim str1(strInput1.Length) As String
-            Dim str2(strInput2.Length) As String
+            Dim arrParts1(strInput1.Length) As String
+            Dim arrParts2(strInput2.Length) As String
 
-            str1 = strInput1.Split(New [Char]() {"."c})
-            str2 = strInput2.Split(New [Char]() {"."c})
+            arrParts1 = strInput1.Split(New [Char]() {"."c})
+            arrParts2 = strInput2.Split(New [Char]() {"."c})
             i = 0
             ' Only as many parts as strInput1 has are compared, so "1.2" against "1.2.1" gives
             ' False. If strInput2 has fewer parts, or a part is not a non-negative number, the
             ' Catch reports a config read error and marks the install failed.
-            While i <= str1.Length - 1
-                If System.Convert.ToUInt32(str1(i)) > System.Convert.ToUInt32(str2(i)) Then
-                    IsStringSmaller = False
+            While i <= arrParts1.Length - 1
+                If System.Convert.ToUInt32(arrParts1(i)) > System.Convert.ToUInt32(arrParts2(i)) Then
+                    IsVersionSmaller = False
                     Exit Function
-                ElseIf System.Convert.ToUInt32(str1(i)) < System.Convert.ToUInt32(str2(i)) Then
-                    IsStringSmaller = True
+                ElseIf System.Convert.ToUInt32(arrParts1(i)) < System.Convert.ToUInt32(arrParts2(i)) Then
+                    IsVersionSmaller = True
                     Exit Function
                 End If
                 i += 1
             End While
-            IsStringSmaller = False
+            IsVersionSmaller = False
         Catch ex As Exception
             MessageBox.Show(Messages.STR_ERROR_READ_CFG, Messages.STR_ERROR_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Error)
             SubMain.mstrFlagFrm = "InstallFail"
@@ -449,14 +449,14 @@ Public Class FixProcess
         Next
         Return True
     End Function
-    Public Function checkType() As Boolean
+    Public Function IsStateServiceDisabled() As Boolean
         Dim regKey As Microsoft.Win32.RegistryKey
         Try
             regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\aspnet_state", False)
-            Dim vs As String = regKey.GetValue("Start").ToString()
+            Dim strStartValue As String = regKey.GetValue("Start").ToString()
             regKey.Close()
             ' A Start value of 4 means the service is disabled, as listed under dwStartType below.
-            If vs.Trim(New Char() {" "c}) = "4" Then
+            If strStartValue.Trim(New Char() {" "c}) = "4" Then
                 Return True
             Else
                 Return False
@@ -470,30 +470,29 @@ Public Class FixProcess
     ''' Tries to set aspnet_state to start automatically. Any failure, including a zero handle from
     ''' either open, ends silently, and the caller learns nothing about the outcome.
     ''' </summary>
-    Public Sub changeType()
+    Public Sub SetStateServiceAutoStart()
         Try
 
             Dim dwAccess As Integer = Convert.ToInt32("0x000F003F", 16) ' Full Access
             Dim dwServiceType As Integer = Convert.ToInt32("0x00000002", 16)
             Dim dwStartType As Integer = Convert.ToInt32("0x0002", 16)
             Dim dwErrorControl As Integer = Convert.ToInt32("0xffffffff", 16)
-            Dim hSCManager As IntPtr
-            Dim lpServiceName As String = Nothing
+            Dim lpMachineName As String = Nothing
             Dim lpDatabaseName As String = Nothing
-            Dim hSCmanager_long As New System.IntPtr(OpenSCManager(lpServiceName, lpDatabaseName, dwAccess))
-            If hSCmanager_long.ToInt32() = 0 Then
+            Dim hSCManager As New System.IntPtr(OpenSCManager(lpMachineName, lpDatabaseName, dwAccess))
+            If hSCManager.ToInt32() = 0 Then
                 Exit Sub
             End If
-            Dim hService As IntPtr = OpenService(hSCmanager_long, "aspnet_state", dwStartType)
+            Dim hService As IntPtr = OpenService(hSCManager, "aspnet_state", dwStartType)
             If hService.ToInt32() = 0 Then
-                CloseServiceHandle(hSCmanager_long)
+                CloseServiceHandle(hSCManager)
                 Exit Sub
             End If
 
             Dim bResult As Boolean = ChangeServiceConfig(hService, CType(dwErrorControl, ServiceType), dwServiceType, dwErrorControl, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
             '-------------------------------
-            CloseServiceHandle(hService.ToInt32())
-            CloseServiceHandle(hSCmanager_long)
+            CloseServiceHandle(hService)
+            CloseServiceHandle(hSCManager)
         Catch ex As Exception
 
         End Try

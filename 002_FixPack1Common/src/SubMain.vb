@@ -38,10 +38,10 @@ Public Module SubMain
         If Not objFix.ReadKeyValue(strSource) Then Return Fail(Messages.STR_ERROR_READ_CFG)
         Dim strNewVersion As String = VerKeyValue
         If Not objFix.ReadKeyValue(strServer) Then Return Fail(Messages.STR_ERROR_READ_CFG)
-        If Not objFix.IsStringSmaller(VerKeyValue, strNewVersion) Then Return True
-        If objFix.checkType() Then
+        If Not objFix.IsVersionSmaller(VerKeyValue, strNewVersion) Then Return True
+        If objFix.IsStateServiceDisabled() Then
             If MessageBox.Show(Messages.STR_SERVICE_STARTUP_TYPE, Messages.STR_ERROR_TITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Return Fail(Messages.STR_NOT_TO_CHANGE)
-            objFix.changeType()
+            objFix.SetStateServiceAutoStart()
         End If
         If Not objFix.StopIIS() Then Return False
 

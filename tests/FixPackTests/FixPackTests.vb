@@ -19,9 +19,9 @@ End Module
 Public Class RuleTests
     <Fact> Sub VersionsCompareNumberByNumber()
         Dim objFix As New FixProcess
-        Assert.True(objFix.IsStringSmaller("1.1.2.0", "1.1.10.0"))
-        Assert.False(objFix.IsStringSmaller("1.10", "1.9"))
-        Assert.False(objFix.IsStringSmaller("1.2.0", "1.2.0"))
+        Assert.True(objFix.IsVersionSmaller("1.1.2.0", "1.1.10.0"))
+        Assert.False(objFix.IsVersionSmaller("1.10", "1.9"))
+        Assert.False(objFix.IsVersionSmaller("1.2.0", "1.2.0"))
     End Sub
 
     <Fact> Sub ReadKeyValueTakesTwoPartVersionLine()
