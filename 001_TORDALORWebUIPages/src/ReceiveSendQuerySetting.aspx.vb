@@ -12,7 +12,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
     ''' Counts update files accepted in ReadMaxVersionFile. A new page object serves each request,
     ''' so it starts at 0.
     ''' </summary>
-    Private indexFile As Integer = 0
+    Private intFileCount As Integer = 0
     Private strIPAddress As String
     Private strUserName As String
 
@@ -44,7 +44,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                 ' An exception before this line leaves the response without any XML.
                 Call ResponseUUS()
             Catch ex As Exception
-                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 3, ex.Message, "Page_Load()", EventLogEntryType.Error, 5004)
+                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, ex.Message, "Page_Load()", EventLogEntryType.Error, 5004)
             End Try
         End If
     End Sub
@@ -95,7 +95,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
             ' "", so both cases log 5101.
             If strUUSCurrent = "" Then
                 'EventLog will be written in the event when UUS doesn't has current version
-                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, 3, "IP Address: " & strIPAddress, "ReadXMLReader()", EventLogEntryType.Warning, 5101)
+                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, "IP Address: " & strIPAddress, "ReadXMLReader()", EventLogEntryType.Warning, 5101)
             End If
             ' Any other text leaves intClientRunMode at 0, and the update check only runs when it
             ' equals the server's run mode.
@@ -110,7 +110,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
         Catch ex As Exception
             If strUUSCurrent = "" Then
                 'EventLog will be written in the event when UUS doesn't has current version
-                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, 3, "SettingInfo. IPAddress: " & strIPAddress, "ReadXMLReader()", EventLogEntryType.Warning, 5101)
+                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5101, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, "SettingInfo. IPAddress: " & strIPAddress, "ReadXMLReader()", EventLogEntryType.Warning, 5101)
             End If
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)
@@ -133,7 +133,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
 
             settings.Encoding = System.Text.Encoding.UTF8
             settings.Indent = True
-            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5207, 1, "IP Address: " & strIPAddress & ". Current Version: " & strUUSCurrent & ". New Version: " & strUUSNew, "Page_Load()", EventLogEntryType.Information, 5207)
+            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5207, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.General, "IP Address: " & strIPAddress & ". Current Version: " & strUUSCurrent & ". New Version: " & strUUSNew, "Page_Load()", EventLogEntryType.Information, 5207)
             objTrace.AddVariable("strUUSNew", strUUSNew)
             objTrace.AddVariable("strUUSPath", strUUSPath)
             objTrace.AddEndDateTime(Now)
@@ -186,9 +186,9 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                         ' Wirte File List
                         xmlW.WriteStartElement("FileList")
                         ' When no file name matched, ReadMaxVersionFile still leaves the array
-                        ' allocated with every slot Nothing, so indexFile, not the array, decides
+                        ' allocated with every slot Nothing, so intFileCount, not the array, decides
                         ' "NoFiles".
-                        If strUUSFileNames Is Nothing Or indexFile = 0 Then
+                        If strUUSFileNames Is Nothing Or intFileCount = 0 Then
                             xmlW.WriteValue("NoFiles")
                         Else
                             For cnt As Integer = 0 To strUUSFileNames.Length - 1
@@ -215,7 +215,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                 Response.Write(sw.ToString())
             End Using
         Catch ex As Exception
-            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 3, ex.Message, "ResponseUUS()", EventLogEntryType.Error, 5004)
+            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Connectivity, ex.Message, "ResponseUUS()", EventLogEntryType.Error, 5004)
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)
             objTrace.ExportMethodInfo()
@@ -232,8 +232,8 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
     ''' False - Current Version >= New Version</returns>
     ''' <remarks></remarks>
     Function CompareCurrentNew() As Boolean
-        Dim intMaxCurrent As Integer = 0
-        Dim intMaxNew As Integer = 0
+        Dim intCurrentSuffix As Integer = 0
+        Dim intNewSuffix As Integer = 0
 
         'Bug 1162(PF1-8824): If strUUSNew is null or empty, return false and do not perform further 
         'processing
@@ -256,12 +256,12 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
             ' A version of 9 characters or fewer counts as suffix 0, since CInt("") would throw. A
             ' suffix that is not a number also throws.
             If strUUSCurrent.Length > 9 Then
-                intMaxCurrent = CInt(strUUSCurrent.Substring(9))
+                intCurrentSuffix = CInt(strUUSCurrent.Substring(9))
             End If
             If strUUSNew.Length > 9 Then
-                intMaxNew = CInt(strUUSNew.Substring(9))
+                intNewSuffix = CInt(strUUSNew.Substring(9))
             End If
-            If intMaxCurrent < intMaxNew Then
+            If intCurrentSuffix < intNewSuffix Then
                 Return True
             Else
                 Return False
@@ -321,26 +321,26 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                                     If System.IO.Directory.GetFiles(strDirPath).Length > 0 Then
                                         ReDim strUUSFileNames(System.IO.Directory.GetFiles(strDirPath).Length - 1)
                                         For cnt As Integer = 0 To System.IO.Directory.GetFiles(strDirPath).Length - 1
-                                            Dim strfilePath As String
-                                            strfilePath = IO.Path.GetFileName(CStr(System.IO.Directory.GetFiles(strDirPath).GetValue(cnt))).ToUpper
+                                            Dim strFileName As String
+                                            strFileName = IO.Path.GetFileName(CStr(System.IO.Directory.GetFiles(strDirPath).GetValue(cnt))).ToUpper
                                             ' Names are upper-cased before this compare, so
                                             ' UUSFileName and WMPFileName only match if the
                                             ' resource text is upper case.
-                                            If (strfilePath = Resources.Resource.UUSFileName Or strfilePath = Resources.Resource.WMPFileName) Then
-                                                strUUSFileNames(cnt) = strfilePath
-                                                indexFile = indexFile + 1
+                                            If (strFileName = Resources.Resource.UUSFileName Or strFileName = Resources.Resource.WMPFileName) Then
+                                                strUUSFileNames(cnt) = strFileName
+                                                intFileCount = intFileCount + 1
                                             End If
                                         Next
                                         'EventLog will be written in the event when UUS has Max Version, but don't download(Don't have file)
-                                        If indexFile = 0 Then
-                                            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, 5, "File Names: " & Resources.Resource.UUSFileName & ", " & Resources.Resource.WMPFileName, "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
+                                        If intFileCount = 0 Then
+                                            Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Configuration, "File Names: " & Resources.Resource.UUSFileName & ", " & Resources.Resource.WMPFileName, "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
                                             objXmlTextReader.Close()
                                             Exit Sub
                                         End If
                                     End If
                                 Else
                                     'EventLog will be written in the event when UUS is being lost
-                                    Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, 8, "Folder Name: " & Replace(strDirPath, "/", "\"), "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
+                                    Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.FileSystem, "Folder Name: " & Replace(strDirPath, "/", "\"), "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
                                 End If
                                 ' Only the first New element with text is used, whether or not its
                                 ' folder was found.
@@ -356,7 +356,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySetting
                 objXmlTextReader.Close()
             Else
                 'EventLog will be written in the event when UUS is being lost
-                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, 5, "File Name: " & Replace(strMaxVersionPath, "/", "\"), "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
+                Call TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5003, TORDALOR.Web.Components.BU.EventLogManagement.EventLogOperator.EventLogItemCategory.Configuration, "File Name: " & Replace(strMaxVersionPath, "/", "\"), "ReadMaxVersionFile()", EventLogEntryType.Error, 5003)
             End If
 
             objTrace.AddEndDateTime(Now)

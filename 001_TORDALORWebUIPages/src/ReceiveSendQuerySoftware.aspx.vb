@@ -23,7 +23,7 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
     Private strASUNew As String = ""
     Private strASUPath As String = ""
     Private strASUFileNames() As String
-    Private indexFile As Integer = 0
+    Private intFileCount As Integer = 0
 
     Private strIPAddress As String     'W128 - 16 May 2007.
     Private intRunMode As Integer
@@ -139,11 +139,11 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
                                 If IO.Directory.Exists(strFolder) Then
                                     If IO.Directory.GetFiles(strFolder).Length > 0 Then
                                         ReDim strASUFileNames(IO.Directory.GetFiles(strFolder).Length - 1)
-                                        Dim strFiles As String
+                                        Dim strFileName As String
                                         For indexFiles As Integer = 0 To IO.Directory.GetFiles(strFolder).Length - 1
-                                            strFiles = IO.Path.GetFileName(CStr(IO.Directory.GetFiles(strFolder).GetValue(indexFiles)))
-                                            strASUFileNames(indexFiles) = strFiles
-                                            indexFile = indexFile + 1
+                                            strFileName = IO.Path.GetFileName(CStr(IO.Directory.GetFiles(strFolder).GetValue(indexFiles)))
+                                            strASUFileNames(indexFiles) = strFileName
+                                            intFileCount = intFileCount + 1
                                         Next
                                     End If
                                 Else
@@ -246,10 +246,10 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
                         xmlWrtr.WriteValue(strASUPath)
                         xmlWrtr.WriteEndElement()
                         xmlWrtr.WriteStartElement("FileList")
-                        If strASUFileNames Is Nothing Or indexFile = 0 Then
+                        If strASUFileNames Is Nothing Or intFileCount = 0 Then
                             xmlWrtr.WriteValue("NoFiles")
                         Else
-                            For indexFiles As Integer = 0 To indexFile - 1
+                            For indexFiles As Integer = 0 To intFileCount - 1
                                 If Not (strASUFileNames(indexFiles) Is Nothing) Then
                                     xmlWrtr.WriteStartElement("File")
                                     xmlWrtr.WriteValue(strASUFileNames.GetValue(indexFiles))
@@ -283,17 +283,17 @@ Partial Public Class UI_Pages_Connectivity_ReceiveSendQuerySoftware
         Dim retVal As Boolean
 
         Try
-            Dim cur(strASUCurrent.Length) As String
-            cur = strASUCurrent.Split("."c)
-            Dim nw(strASUNew.Length) As String
-            nw = strASUNew.Split("."c)
+            Dim strCurrentParts(strASUCurrent.Length) As String
+            strCurrentParts = strASUCurrent.Split("."c)
+            Dim strNewParts(strASUNew.Length) As String
+            strNewParts = strASUNew.Split("."c)
             ' A current version with fewer parts is compared with its missing parts as 0.
-            If cur.Length < nw.Length Then ReDim Preserve cur(nw.Length - 1)
-            For i As Integer = 0 To cur.Length - 1
-                If Convert.ToUInt32(cur(i)) > Convert.ToUInt32(nw(i)) Then
+            If strCurrentParts.Length < strNewParts.Length Then ReDim Preserve strCurrentParts(strNewParts.Length - 1)
+            For i As Integer = 0 To strCurrentParts.Length - 1
+                If Convert.ToUInt32(strCurrentParts(i)) > Convert.ToUInt32(strNewParts(i)) Then
                     retVal = False
                     Exit Try
-                ElseIf Convert.ToUInt32(cur(i)) < Convert.ToUInt32(nw(i)) Then
+                ElseIf Convert.ToUInt32(strCurrentParts(i)) < Convert.ToUInt32(strNewParts(i)) Then
                     retVal = True
                     Exit Try
 

@@ -369,7 +369,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                 objTraceOperator.InException = False
 
                 Dim objUserInfo As UserInfo = UserOperator.GetUserInfoBySerialNo(strUserSerialNo, Session.SessionID.ToString)
-                Dim intPagesCurrent As Integer = objUserInfo.PagesLimitPrinted
+                Dim intPagesLimitPrinted As Integer = objUserInfo.PagesLimitPrinted
                 intPagesMAX = objUserInfo.PagesLimitDefault + objUserInfo.PagesLimitAdded
 
                 If Not blnLUP Then
@@ -377,7 +377,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                     If objUserInfo.NoLimitation = "1" Then
                         Return False
                     Else
-                        If (intPagesCurrent + objJobInfo.Pages) > intPagesMAX Then
+                        If (intPagesLimitPrinted + objJobInfo.Pages) > intPagesMAX Then
 
                             intPrintableStatus = 5
                             Return True
@@ -392,7 +392,7 @@ Namespace Global.TORDALOR.Web.BU.Service.Connectivity
                             Return False
                         Else
                             blnNoLimitation = False
-                            If (intPagesCurrent + objJobInfo.Pages) > intPagesMAX Then
+                            If (intPagesLimitPrinted + objJobInfo.Pages) > intPagesMAX Then
 
                                 intPrintableStatus = 5
                                 Return True
