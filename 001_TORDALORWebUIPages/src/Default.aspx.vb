@@ -32,7 +32,7 @@ Partial Public Class _Default
 #Region "Event Handlers"
 
     ''' <summary>
-    ''' hộ óc LOad tị máy chủ
+    ''' Loads the content module for the requested pid and builds the menu for the user's role.
     ''' </summary>
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '----------Declare Trace Object----------------
@@ -85,11 +85,11 @@ Partial Public Class _Default
                 ' Get User ID and Role of user
                 strUserSerialNo = Session(Resource.SessionSerialNoName)
 
-                Dim strRoleOfUser As Char = CType(Session(Resource.SessionRoleName), Char)
+                Dim chrRole As Char = CType(Session(Resource.SessionRoleName), Char)
                 ' Write variable to Trace Object
                 objTrace.AddVariable("pid", Request.QueryString("pid"))
                 objTrace.AddVariable("strUserSerialNo", strUserSerialNo)
-                objTrace.AddVariable("chrRole", strRoleOfUser)
+                objTrace.AddVariable("chrRole", chrRole)
                 Dim objContentTemplate As New ContentTemplate
                 ' Try to load corresponding control base on pid
                 Dim ctlToAdd As System.Web.UI.Control
@@ -131,52 +131,52 @@ Partial Public Class _Default
                 ' Add tabItem and load control into place holder
                 ' Add first item
                 idTORDALORMenu.Items.Add(New TORDALORUserTabItem("ISec", 1, Nothing))
-                Dim sub_item As TORDALOR.Web.Components.UI.WebControls.UserMenuControl.TORDALORUserTabItem
+                Dim objMainItem As TORDALOR.Web.Components.UI.WebControls.UserMenuControl.TORDALORUserTabItem
 
                 ' Add Main Item Menu
-                If CType(strRoleOfUser, String) = "4" Or
-                    CType(strRoleOfUser, String) = "5" Or
-                    CType(strRoleOfUser, String) = "6" Or
-                    CType(strRoleOfUser, String) = "7" Then
+                If CType(chrRole, String) = "4" Or
+                    CType(chrRole, String) = "5" Or
+                    CType(chrRole, String) = "6" Or
+                    CType(chrRole, String) = "7" Then
 
-                    sub_item = New TORDALORUserTabItem(Resource.UserMainMenu, 4, Nothing)
-                    sub_item.AddSubItem(Resource.UserSubMenu1, 41)
-                    sub_item.AddSubItem(Resource.UserSubMenu2, 42)
-                    idTORDALORMenu.Items.Add(sub_item)
+                    objMainItem = New TORDALORUserTabItem(Resource.UserMainMenu, 4, Nothing)
+                    objMainItem.AddSubItem(Resource.UserSubMenu1, 41)
+                    objMainItem.AddSubItem(Resource.UserSubMenu2, 42)
+                    idTORDALORMenu.Items.Add(objMainItem)
 
                 End If
-                If CType(strRoleOfUser, String) = "2" Or
-                    CType(strRoleOfUser, String) = "3" Or
-                    CType(strRoleOfUser, String) = "6" Or
-                    CType(strRoleOfUser, String) = "7" Then
+                If CType(chrRole, String) = "2" Or
+                    CType(chrRole, String) = "3" Or
+                    CType(chrRole, String) = "6" Or
+                    CType(chrRole, String) = "7" Then
 
-                    sub_item = New TORDALORUserTabItem(Resource.ApproverMainMenu, 5, Nothing)
-                    sub_item.AddSubItem(Resource.ApproverSubMenu1, 51)
-                    sub_item.AddSubItem(Resource.ApproverSubMenu2, 52)
+                    objMainItem = New TORDALORUserTabItem(Resource.ApproverMainMenu, 5, Nothing)
+                    objMainItem.AddSubItem(Resource.ApproverSubMenu1, 51)
+                    objMainItem.AddSubItem(Resource.ApproverSubMenu2, 52)
                     ' add setting printer
                     If ReadLimitationConfigFile.LUPKeyValue Then
-                        sub_item.AddSubItem(Resource.AdminSubMenuPrinter, 65)
+                        objMainItem.AddSubItem(Resource.AdminSubMenuPrinter, 65)
                     End If
-                    idTORDALORMenu.Items.Add(sub_item)
+                    idTORDALORMenu.Items.Add(objMainItem)
                 End If
-                If CType(strRoleOfUser, String) = "1" Or
-                    CType(strRoleOfUser, String) = "3" Or
-                    CType(strRoleOfUser, String) = "5" Or
-                    CType(strRoleOfUser, String) = "7" Then
+                If CType(chrRole, String) = "1" Or
+                    CType(chrRole, String) = "3" Or
+                    CType(chrRole, String) = "5" Or
+                    CType(chrRole, String) = "7" Then
 
-                    sub_item = New TORDALORUserTabItem(Resource.AdminMainMenu, 6, Nothing)
-                    sub_item.AddSubItem(Resource.AdminSubMenu1, 61)
-                    sub_item.AddSubItem(Resource.AdminSubMenu2, 62)
+                    objMainItem = New TORDALORUserTabItem(Resource.AdminMainMenu, 6, Nothing)
+                    objMainItem.AddSubItem(Resource.AdminSubMenu1, 61)
+                    objMainItem.AddSubItem(Resource.AdminSubMenu2, 62)
                     ' add setting printer for admin
                     If ReadLimitationConfigFile.LUPKeyValue Then
-                        sub_item.AddSubItem(Resource.AdminSubMenuPrinter, 65)
+                        objMainItem.AddSubItem(Resource.AdminSubMenuPrinter, 65)
                     End If
                     If ReadConfigFile.LDAPAuthKeyValue Then
-                        sub_item.AddSubItem(Resource.AdminSubMenuLDAP, 66)
+                        objMainItem.AddSubItem(Resource.AdminSubMenuLDAP, 66)
                     End If
-                    sub_item.AddSubItem(Resource.AdminSubMenu3, 63)
-                    sub_item.AddSubItem(Resource.AdminSubMenu4, 64)
-                    idTORDALORMenu.Items.Add(sub_item)
+                    objMainItem.AddSubItem(Resource.AdminSubMenu3, 63)
+                    objMainItem.AddSubItem(Resource.AdminSubMenu4, 64)
+                    idTORDALORMenu.Items.Add(objMainItem)
 
                 End If
                 objTrace.AddEndDateTime(Now())

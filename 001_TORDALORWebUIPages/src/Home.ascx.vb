@@ -35,21 +35,21 @@ Public Class Home
 
   Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     Try
-      Dim xx As TORDALOR.Web.Components.BU.SysSetting.SysSettingInfo = New TORDALOR.Web.Components.BU.SysSetting.SysSettingInfo()
-      Dim sso As TORDALOR.Web.Components.BU.SysSetting.SysSettingOperator = New TORDALOR.Web.Components.BU.SysSetting.SysSettingOperator()
-      xx = TORDALOR.Web.Components.BU.SysSetting.SysSettingOperator.GetCurrentSysSetting(Session.SessionID.ToString())
+      Dim objSysSetting As TORDALOR.Web.Components.BU.SysSetting.SysSettingInfo = New TORDALOR.Web.Components.BU.SysSetting.SysSettingInfo()
+      Dim objSysSettingOp As TORDALOR.Web.Components.BU.SysSetting.SysSettingOperator = New TORDALOR.Web.Components.BU.SysSetting.SysSettingOperator()
+      objSysSetting = TORDALOR.Web.Components.BU.SysSetting.SysSettingOperator.GetCurrentSysSetting(Session.SessionID.ToString())
 
       ' The contact is kept in session for other pages and encoded before display. A missing
       ' contact throws here and goes to the catch.
-      Session(Resources.Resource.SessionWebContactName) = xx.WebContact
+      Session(Resources.Resource.SessionWebContactName) = objSysSetting.WebContact
       Me.lblWebContact.Text = System.Web.HttpUtility.HtmlEncode(Session(Resources.Resource.SessionWebContactName).ToString())
 
       Me.lblVersion.Text = TORDALOR.Web.Components.BU.ConfigFileManagement.ReadConfigFile.VerKeyValue
 
       ' Only the first character of the stored role is compared. The digit works as a mask: 4
       ' shows the user menu, 2 the approver menu and 1 the admin menu, so 7 shows all three.
-      Dim xRoleName As Char = Session.Item(Resources.Resource.SessionRoleName)
-      Select Case xRoleName
+      Dim chrRole As Char = Session.Item(Resources.Resource.SessionRoleName)
+      Select Case chrRole
         Case "4", "5", "6", "7"
           Me.hlUserMain.Visible = True
           blUser.Visible = True
@@ -58,7 +58,7 @@ Public Class Home
           blUser.Visible = False
       End Select
 
-      Select Case xRoleName
+      Select Case chrRole
         Case "2", "3", "6", "7"
           Me.hlApproverMain.Visible = True
           Me.blApprover.Visible = True
@@ -74,7 +74,7 @@ Public Class Home
           Me.blApprover.Visible = False
       End Select
 
-      Select Case xRoleName
+      Select Case chrRole
         Case "1", "3", "5", "7"
           Me.hlAdminMain.Visible = True
           Me.blAdmin.Visible = True
@@ -104,7 +104,7 @@ Public Class Home
 
       ' Role "0" or blank matches none of the cases above, so every menu stays hidden and this
       ' warning is the only hint. A missing or empty role converts to the null character.
-      If (xRoleName = "0" Or xRoleName.ToString().Trim(ControlChars.NullChar, " "c).Length = 0) Then
+      If (chrRole = "0" Or chrRole.ToString().Trim(ControlChars.NullChar, " "c).Length = 0) Then
         lblM3.Text = Resources.Resource.WARNING01()
       End If
 

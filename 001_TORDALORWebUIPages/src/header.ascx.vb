@@ -20,12 +20,12 @@ Public Class header
 
         If (Session(Resources.Resource.SessionPID) IsNot Nothing) Then
             Dim objHelp As New TORDALOR.Web.Components.BU.Common.Help
-            Dim obj As New TORDALOR.Web.Components.BU.Common.Common
-            hlHome.Text = Server.HtmlEncode(obj.BreakStr_Old(Session(Resources.Resource.SessionUserNameName) & " " & Resources.Resource.HeaderText.ToString & Resources.Resource.LblHomepage, 45))
+            Dim objCommon As New TORDALOR.Web.Components.BU.Common.Common
+            hlHome.Text = Server.HtmlEncode(objCommon.BreakStr_Old(Session(Resources.Resource.SessionUserNameName) & " " & Resources.Resource.HeaderText.ToString & Resources.Resource.LblHomepage, 45))
 
             ' A non-numeric pid throws InvalidCastException here, unhandled in this method.
-            Dim spid As Integer = CInt(Request.QueryString("pid"))
-            Dim idFile As String = objHelp.takeIDHelpFile(spid)
+            Dim intPID As Integer = CInt(Request.QueryString("pid"))
+            Dim idFile As String = objHelp.takeIDHelpFile(intPID)
 
             ' Example: idFile "12" gives "~/HELP/index12.html".
             hlHelp.NavigateUrl = "~/HELP/index"

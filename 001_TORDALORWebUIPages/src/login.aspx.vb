@@ -180,7 +180,7 @@ Partial Public Class login
         Try
 
 
-            Dim strPasEncrypt As String = ""
+            Dim strSerialNo As String = ""
             Dim MD5Enc As New System.Security.Cryptography.MD5CryptoServiceProvider
             Dim ASCIIEnc As New System.Text.ASCIIEncoding()
             Dim ByteSourceText As Byte()
@@ -202,11 +202,11 @@ Partial Public Class login
                 strText = Convert.ToBase64String(ByteHash)
 
                 If (password.Value = Left(strText, 22)) Then
-                    strPasEncrypt = objUser.SerialNo
+                    strSerialNo = objUser.SerialNo
                 End If
 
-                If (strPasEncrypt.Length > 0) Then
-                    Session(Resources.Resource.SessionSerialNoName) = strPasEncrypt
+                If (strSerialNo.Length > 0) Then
+                    Session(Resources.Resource.SessionSerialNoName) = strSerialNo
                     Session(Resources.Resource.SessionRoleName) = objUser.Role
                     Session(Resources.Resource.SessionUserNameName) = objUser.UserName
                     Dim charRole As Char = CType(Session(Resources.Resource.SessionRoleName), Char)
@@ -254,7 +254,7 @@ Partial Public Class login
             Dim strBaseDN As String
             Dim intMethod As Integer
             Dim strCheckUser As String
-            Dim strAttributeTypeToFind As String = ""
+            Dim strAuthMethod As String = ""
 
             Dim objUser As TORDALOR.Web.Components.BU.UserManagement.UserInfo
             Dim objSysSetting As TORDALOR.Web.Components.BU.SysSetting.SysSettingInfo
@@ -280,9 +280,9 @@ Partial Public Class login
 
                 strBaseDN = objSysSetting.LDAPServerBaseDN
 
-                strAttributeTypeToFind = objSysSetting.LDAPServerAuthMethod
+                strAuthMethod = objSysSetting.LDAPServerAuthMethod
 
-                intMethod = CInt(strAttributeTypeToFind)
+                intMethod = CInt(strAuthMethod)
 
                 strCheckUser = TORDALOR.Web.Components.BU.LDAPManagement.LDAPOperator.LDAPAuthentication(0, _
                                                                         strHost, _

@@ -143,11 +143,11 @@ Public Class global_asax
     ''' at second 0 it gives 60000.
     ''' </summary>
     Public Shared Function CalculateSleepTime() As Integer
-        Dim dbtime As Date
+        Dim dtNow As Date
         Dim intSecond, intValue As Integer
         Try
-            dbtime = Now()
-            intSecond = dbtime.Second
+            dtNow = Now()
+            intSecond = dtNow.Second
             intValue = (60 - intSecond) * 1000
             Return intValue
         Catch ex As Exception
