@@ -8,22 +8,22 @@ Partial Public Class UI_PageModules_Common_ChangeUserInformation_ChangeUserInfoC
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         '轉換第二碼role
-        Dim strRoleChange As Char
-        strRoleChange = Session(Resources.Resource.SessionRoleName)
+        Dim chrRole As Char
+        chrRole = Session(Resources.Resource.SessionRoleName)
 
         '檢查是否為第一次載入本頁
         If Not Page.IsPostBack Then
             '由url參數判斷為何頁面代號  
-            Dim strTempStr As String
+            Dim strPageType As String
             ' Only the first character of pid picks the area; for example, pid=42 is treated as
             ' area "4".
-            strTempStr = Request.QueryString("pid").Substring(0, 1)
-            Select Case strTempStr
+            strPageType = Request.QueryString("pid").Substring(0, 1)
+            Select Case strPageType
                 Case "4"
                     ' The role digit works as a set of bit flags: 4 opens this area, 2 opens the
                     ' pid 5 area and 1 opens the pid 6 area. For example, role 6 (4 + 2) passes
                     ' here and in case "5", but not in case "6".
-                    If (strRoleChange = "4" Or strRoleChange = "5" Or strRoleChange = "6" Or strRoleChange = "7") Then
+                    If (chrRole = "4" Or chrRole = "5" Or chrRole = "6" Or chrRole = "7") Then
                         Session(Resources.Resource.SessionPageTypeID) = CType("4", Integer)
                     Else
                         ' Passing False does not end the request, so the rest of Page_Load still
@@ -31,13 +31,13 @@ Partial Public Class UI_PageModules_Common_ChangeUserInformation_ChangeUserInfoC
                         Response.Redirect("default.aspx?pid=1", False)
                     End If
                 Case "5"
-                    If (strRoleChange = "2" Or strRoleChange = "3" Or strRoleChange = "6" Or strRoleChange = "7") Then
+                    If (chrRole = "2" Or chrRole = "3" Or chrRole = "6" Or chrRole = "7") Then
                         Session(Resources.Resource.SessionPageTypeID) = CType("2", Integer)
                     Else
                         Response.Redirect("default.aspx?pid=1", False)
                     End If
                 Case "6"
-                    If (strRoleChange = "1" Or strRoleChange = "3" Or strRoleChange = "5" Or strRoleChange = "7") Then
+                    If (chrRole = "1" Or chrRole = "3" Or chrRole = "5" Or chrRole = "7") Then
                         Session(Resources.Resource.SessionPageTypeID) = CType("1", Integer)
                     Else
                         Response.Redirect("default.aspx?pid=1", False)
@@ -82,8 +82,8 @@ Partial Public Class UI_PageModules_Common_ChangeUserInformation_ChangeUserInfoC
         End Select
 
         '判斷session是否存在
-        If Char.IsNumber(strRoleChange) Then
-            intRole = AscW(strRoleChange) - AscW(0)
+        If Char.IsNumber(chrRole) Then
+            intRole = AscW(chrRole) - AscW(0)
         End If
         ' intRole stays 0 when the session role is not a digit, so that case also fails this check
         ' and goes to pid=3.

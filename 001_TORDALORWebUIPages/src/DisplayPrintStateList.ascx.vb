@@ -28,12 +28,12 @@ Partial Public Class DisplayPrintStateList
     ''' <param name="e">Arguments</param>
     ''' <remarks></remarks>
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim iRoleLevel As Char
+        Dim chrRoleLevel As Char
         Dim stRequest As String
-        Dim intDPSCase As Integer
+        Dim intRoleLevel As Integer
         Try
             ' Only the first character of the session value is used as the role level.
-            iRoleLevel = CChar(Session(Resources.Resource.SessionRoleName))
+            chrRoleLevel = CChar(Session(Resources.Resource.SessionRoleName))
             lblMsg.Text = ""
             If Not (Page.IsPostBack) Then
                 'Get pageID from ResourceKey
@@ -46,27 +46,27 @@ Partial Public Class DisplayPrintStateList
                 Select Case stRequest
                     Case "4"
                         ' Store page id into session
-                        Select Case CStr(iRoleLevel)
+                        Select Case CStr(chrRoleLevel)
                             Case "4", "5", "6", "7"
                                 ' Store page id into session
-                                Session(Resources.Resource.SessionPageTypeID) = CInt(4)
+                                Session(Resources.Resource.SessionPageTypeID) = 4
                             Case Else
                                 ' With False the request is not ended, so the rest of Page_Load
                                 ' still runs after this call.
                                 Response.Redirect("default.aspx?pid=1", False)
                         End Select
                     Case "5"
-                        Select Case CStr(iRoleLevel)
+                        Select Case CStr(chrRoleLevel)
                             Case "2", "3", "6", "7"
-                                Session(Resources.Resource.SessionPageTypeID) = CInt(2)
+                                Session(Resources.Resource.SessionPageTypeID) = 2
                                 ' Store page id into session
                             Case Else
                                 Response.Redirect("default.aspx?pid=1", False)
                         End Select
                     Case "6"
-                        Select Case CStr(iRoleLevel)
+                        Select Case CStr(chrRoleLevel)
                             Case "1", "3", "5", "7"
-                                Session(Resources.Resource.SessionPageTypeID) = CInt(1)
+                                Session(Resources.Resource.SessionPageTypeID) = 1
                                 ' Store page id into session
                             Case Else
                                 Response.Redirect("default.aspx?pid=1", False)
@@ -128,8 +128,8 @@ Partial Public Class DisplayPrintStateList
 
             ' This turns the digit character into its value, e.g. "5" into 5. A non-digit leaves
             ' 0, which fails the 1 to 7 range check and redirects home.
-            If Char.IsNumber(iRoleLevel) Then intDPSCase = AscW(iRoleLevel) - AscW(CStr(0))
-            If intDPSCase > 0 And intDPSCase < 8 Then
+            If Char.IsNumber(chrRoleLevel) Then intRoleLevel = AscW(chrRoleLevel) - AscW(CStr(0))
+            If intRoleLevel > 0 And intRoleLevel < 8 Then
                 If Not (Page.IsPostBack) Then
                     Dim lngTop As Long = 60
                     ' The first load fetches six pages' worth of rows, e.g. 60 for a page size of
@@ -499,8 +499,8 @@ Partial Public Class DisplayPrintStateList
     Protected Sub dgPrintLogList_ItemCreated(ByVal sender As Object, ByVal e As DataGridItemEventArgs) Handles dgPrintLogList.ItemCreated
         Try
             Dim tc As New TableCell
-            Dim ip, c As Integer
-            Dim iPgc As Integer
+            Dim intPageIndex, intFirstRecord As Integer
+            Dim intLastRecord As Integer
             If (e.Item.ItemType = ListItemType.Pager) Then
                 If (dgPrintLogList.PageCount > 0) Then
                     Dim tcl As TableCell = CType(e.Item.Controls(0), TableCell)
@@ -515,24 +515,24 @@ Partial Public Class DisplayPrintStateList
                             tc.ColumnSpan = dgPrintLogList.Columns.Count
                         End If
                         Dim tcl0 As TableCell = CType(e.Item.Controls(0), TableCell)
-                        ip = dgPrintLogList.CurrentPageIndex
+                        intPageIndex = dgPrintLogList.CurrentPageIndex
                         ' Example: with a page size of 10, page index 2 and 25 records, the range
                         ' reads 21-25 after the clipping below. With no records both ends stay 0.
-                        c = CInt(ip.ToString) * dgPrintLogList.PageSize
+                        intFirstRecord = intPageIndex * dgPrintLogList.PageSize
                         tc.HorizontalAlign = HorizontalAlign.Left
                         ' dgBinding keeps the total in view state before DataBind, so a postback
                         ' that rebuilds the grid from view state shows it too.
                         lngTotalRecords = CLng(ViewState("TotalRecords"))
                         tc.Text = Resources.Resource.TotalInJapanese + lngTotalRecords.ToString
                         tc.Style.Add("border-right-width", "0")
-                        iPgc = c + dgPrintLogList.PageSize
+                        intLastRecord = intFirstRecord + dgPrintLogList.PageSize
                         If lngTotalRecords > 0 Then
-                            c = c + 1
+                            intFirstRecord = intFirstRecord + 1
                         End If
-                        If iPgc > lngTotalRecords Then
-                            iPgc = CInt(lngTotalRecords)
+                        If intLastRecord > lngTotalRecords Then
+                            intLastRecord = CInt(lngTotalRecords)
                         End If
-                        tc.Text = tc.Text + Resources.Resource.FromInJapanese + c.ToString + "-" + iPgc.ToString.ToString + Resources.Resource.ToInJapanese
+                        tc.Text = tc.Text + Resources.Resource.FromInJapanese + intFirstRecord.ToString + "-" + intLastRecord.ToString + Resources.Resource.ToInJapanese
                         If dgPrintLogList.Columns.Count > 1 Then
                             e.Item.Controls.AddAt(0, tc)
                             ' The pager cell gives up the span the total cell takes, so the row

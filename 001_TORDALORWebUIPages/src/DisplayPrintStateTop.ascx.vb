@@ -48,7 +48,7 @@ Public Class DisplayPrintStateTop
     Public Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The role is held in the session as text, and only its first character is kept.
-            Dim strRole As Char = Session.Item(RES.SessionRoleName)
+            Dim chrRole As Char = Session.Item(RES.SessionRoleName)
             Dim strDisplayNumberDropDowAll As String = RES.DisplayNumberDropDowAll
             Dim strDisplayNumberDropDownEvery As String = RES.DisplayNumberDropDownEvery
             If Not Page.IsPostBack Then
@@ -58,7 +58,7 @@ Public Class DisplayPrintStateTop
                 Dim strPageNo As String = Request.QueryString("pid").Substring(0, 1)
                 Select Case strPageNo
                     Case "4"
-                        Select Case strRole
+                        Select Case chrRole
                             Case "4", "5", "6", "7"
                                 Session.Item(RES.SessionPageTypeID) = 4
                             Case Else
@@ -68,14 +68,14 @@ Public Class DisplayPrintStateTop
                                 Response.Redirect("default.aspx?pid=1", False)
                         End Select
                     Case "5"
-                        Select Case strRole
+                        Select Case chrRole
                             Case "2", "3", "6", "7"
                                 Session.Item(RES.SessionPageTypeID) = 2
                             Case Else
                                 Response.Redirect("default.aspx?pid=1", False)
                         End Select
                     Case "6"
-                        Select Case strRole
+                        Select Case chrRole
                             Case "1", "3", "5", "7"
                                 Session.Item(RES.SessionPageTypeID) = 1
                             Case Else
@@ -106,10 +106,10 @@ Public Class DisplayPrintStateTop
                 hlSub2.NavigateUrl = "~/default.aspx?pid=62"
             End If
 
-            If Char.IsNumber(strRole) Then
+            If Char.IsNumber(chrRole) Then
                 ' AscW(0) converts the number 0 to the text "0", so this subtracts the code of "0"
                 ' and turns the role character into its digit value, for example "5" becomes 5.
-                intRole = AscW(strRole) - AscW(0)
+                intRole = AscW(chrRole) - AscW(0)
                 ' Roles 1 to 7 act as three flags: 4 opens page type 4, 2 opens type 2 and 1 opens
                 ' type 1, matching the role lists in the Select above. Role 5 (4+1), for example,
                 ' may use pid 4 and pid 6.
@@ -258,7 +258,7 @@ Public Class DisplayPrintStateTop
 
             ' Several groups can be selected. For example, "all" plus G1 gives "ALL,G1". On
             ' non-admin pages the list is empty and the result is "".
-            For i As Integer = 0 To CInt(lblGroup.Items.Count) - 1
+            For i As Integer = 0 To lblGroup.Items.Count - 1
                 If lblGroup.Items.Item(i).Selected = True Then
                     If i = 0 Then
                         strGroupCode += "ALL,"
