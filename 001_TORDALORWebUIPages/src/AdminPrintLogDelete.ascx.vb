@@ -173,7 +173,7 @@ Public Class AdminPrintLogDelete
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
         Dim objTracelog As New Components.BU.TraceManagement.TraceOperator
         Try
-            Dim objCommon As New Components.BU.Common.FormatDateTime
+            Dim objFormatDateTime As New Components.BU.Common.FormatDateTime
 
             objTracelog.InException = False
             objTracelog.AddMethodName("AdminPrintLogDelete - btnDelete_Click()")
@@ -181,24 +181,24 @@ Public Class AdminPrintLogDelete
 
             ' The from date starts at 00:00:00 and the to date ends at 23:59:59, so both days are
             ' fully included. Day 1 to day 5 covers five whole days.
-            Dim fd As String = ddlFY.SelectedValue & "/" & ddlFM.SelectedValue & "/" & ddlFD.SelectedValue & " 00:00:00"
-            fd = objCommon.ConvertStr(fd)
-            Dim td As String = ddlTY.SelectedValue & "/" & ddlTM.SelectedValue & "/" & ddlTD.SelectedValue & " 23:59:59"
-            td = objCommon.ConvertStr(td)
+            Dim strFromDate As String = ddlFY.SelectedValue & "/" & ddlFM.SelectedValue & "/" & ddlFD.SelectedValue & " 00:00:00"
+            strFromDate = objFormatDateTime.ConvertStr(strFromDate)
+            Dim strToDate As String = ddlTY.SelectedValue & "/" & ddlTM.SelectedValue & "/" & ddlTD.SelectedValue & " 23:59:59"
+            strToDate = objFormatDateTime.ConvertStr(strToDate)
 
-            objTracelog.AddVariable("strFromDate", fd)
-            objTracelog.AddVariable("strToDate", td)
+            objTracelog.AddVariable("strFromDate", strFromDate)
+            objTracelog.AddVariable("strToDate", strToDate)
             ' The trace is exported before validation, so it also records rejected ranges.
             objTracelog.AddEndDateTime(Now())
             objTracelog.ExportMethodInfo()
 
             ' AndAlso makes CDate run only on strings IsDate accepted. A from date equal to the to
             ' date is allowed.
-            If IsDate(fd) AndAlso IsDate(td) AndAlso CDate(fd) <= CDate(td) Then
+            If IsDate(strFromDate) AndAlso IsDate(strToDate) AndAlso CDate(strFromDate) <= CDate(strToDate) Then
                 ' Page 631 reads the range from these session keys, so both must be set before the
                 ' redirect.
-                Session(Resources.Resource.SessionFromDateDel) = fd
-                Session(Resources.Resource.SessionToDateDel) = td
+                Session(Resources.Resource.SessionFromDateDel) = strFromDate
+                Session(Resources.Resource.SessionToDateDel) = strToDate
                 Response.Redirect("default.aspx?pid=631", False)
             Else
                 Me.lblMsg.Text = Resources.Resource.ERROR02 & "<br/>"

@@ -89,8 +89,7 @@ Public Class AdminSetENV
             Dim objCommon As New TORDALOR.Web.Components.BU.Common.Common
             Me.lblMsg.Text = objCommon.ErrorException
             'Every time error occurs this event will be raised
-            Dim EventLogMsg As String = Resources.Resource.EventLogMessage5004
-            WriteEntry(EventLogMsg, 2, ex.Message.ToString, "Page_Load()", EventLogEntryType.Error, 5004)
+            WriteEntry(Resources.Resource.EventLogMessage5004, 2, ex.Message.ToString, "Page_Load()", EventLogEntryType.Error, 5004)
         End Try
         objTrace.AddEndDateTime(Now)
         objTrace.ExportMethodInfo()
@@ -123,8 +122,8 @@ Public Class AdminSetENV
 
             Dim isLimitationEnabled As Boolean = (objSysSettingInfo.LimitationEnabled <> 0)
             Dim strResetDate1 As String = CType(objSysSettingInfo.LimitationResetDate1, String)
-            Dim strResetDateTime As String = objSysSettingInfo.LimitationResetTime
-            Dim strResetInterval As Integer = objSysSettingInfo.LimitationResetInterval
+            Dim strResetTime As String = objSysSettingInfo.LimitationResetTime
+            Dim intResetInterval As Integer = objSysSettingInfo.LimitationResetInterval
             If isLimitationEnabled = False Then
                 Me.LOPType1.Checked = False
                 Me.LOPType2.Checked = False
@@ -143,7 +142,7 @@ Public Class AdminSetENV
                         Me.LOPType2.Checked = False
                         Me.LOPType3.Checked = False
                         Me.LOPType5.Checked = False
-                        Me.Interval1.Text = CType(strResetInterval, String)
+                        Me.Interval1.Text = CType(intResetInterval, String)
                     Case 2
                         Me.LOPType1.Checked = False
                         Me.LOPType2.Checked = True
@@ -152,7 +151,7 @@ Public Class AdminSetENV
                         ' Date1 1 is Sunday, matching the list order with Sunday first, so the
                         ' index is Date1 - 1.
                         Me.ddlDayOfWeek.SelectedIndex = objSysSettingInfo.LimitationResetDate1 - 1
-                        Me.Interval2.Text = CType(strResetInterval, String)
+                        Me.Interval2.Text = CType(intResetInterval, String)
                     Case 3
                         Me.LOPType1.Checked = False
                         Me.LOPType2.Checked = False
@@ -161,7 +160,7 @@ Public Class AdminSetENV
                         Me.LOPType32.Checked = False
                         Me.LOPType5.Checked = False
                         Me.ddlDayInMonth.SelectedIndex = CInt(strResetDate1) - 1
-                        Me.Interval3.Text = CType(strResetInterval, String)
+                        Me.Interval3.Text = CType(intResetInterval, String)
                     Case 4
                         Me.LOPType1.Checked = False
                         Me.LOPType2.Checked = False
@@ -169,7 +168,7 @@ Public Class AdminSetENV
                         Me.LOPType31.Checked = False
                         Me.LOPType32.Checked = True
                         Me.LOPType5.Checked = False
-                        Me.Interval3.Text = CType(strResetInterval, String)
+                        Me.Interval3.Text = CType(intResetInterval, String)
                     Case 5
                         Me.LOPType1.Checked = False
                         Me.LOPType2.Checked = False
@@ -179,12 +178,12 @@ Public Class AdminSetENV
                         ' last two digits is the month, and the last two digits are the day.
                         Me.ddlMonth.SelectedIndex = CInt(strResetDate1.Substring(0, strResetDate1.Length - 2)) - 1
                         Me.ddlDate.SelectedIndex = CInt(strResetDate1.Substring(strResetDate1.Length - 2, 2)) - 1
-                        Me.Interval4.Text = CType(strResetInterval, String)
+                        Me.Interval4.Text = CType(intResetInterval, String)
                 End Select
                 ' LimitationResetTime is "HH:mm". The hour and minute lists start at 0, so each
                 ' value equals its index.
-                Me.ddlHour.SelectedIndex = CInt(strResetDateTime.Substring(0, 2))
-                Me.ddlMinute.SelectedIndex = CInt(strResetDateTime.Substring(3, 2))
+                Me.ddlHour.SelectedIndex = CInt(strResetTime.Substring(0, 2))
+                Me.ddlMinute.SelectedIndex = CInt(strResetTime.Substring(3, 2))
                 ' Appends to the label rather than replacing it, adding the next reset date and
                 ' time cut to their first 16 characters.
                 Me.lblF2.Text &= objFormatDateTime.ConvertStr(objSysSettingInfo.LimitationResetDateTime.ToString).Substring(0, 16)
@@ -316,8 +315,7 @@ Public Class AdminSetENV
             Dim objcommon1 As New TORDALOR.Web.Components.BU.Common.Common
             Me.lblMsg.Text = objcommon1.ErrorException
             'Every time error occurs this event will be raised
-            Dim EventLogMsg As String = Resources.Resource.EventLogMessage5004
-            WriteEntry(EventLogMsg, 3, ex.Message.ToString, "btnSend_Click()", EventLogEntryType.Error, 5004)
+            WriteEntry(Resources.Resource.EventLogMessage5004, 3, ex.Message.ToString, "btnSend_Click()", EventLogEntryType.Error, 5004)
         End Try
         objTrace.AddEndDateTime(Now)
         objTrace.ExportMethodInfo()

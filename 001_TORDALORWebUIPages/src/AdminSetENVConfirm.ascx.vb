@@ -71,29 +71,29 @@ Public Class AdminSetENVConfirm
             ' CChar keeps only the first character of the session role, and only "1", "3", "5" and
             ' "7" may use this screen. HasSettingRole repeats the same test, so the two lists must
             ' be changed together.
-            Dim strRole As Char = CChar(Session(Resources.Resource.SessionRoleName))
+            Dim chrRole As Char = CChar(Session(Resources.Resource.SessionRoleName))
             'Kiem tra quyen truy cap cua user vao man hinh nay
-            Dim strInterval As String = ""
+            Dim strNewResetDate As String = ""
             Dim strResetTime As String = ""
             Dim intResetInterval, intResetType As Integer
             ' Each changed value is shown in red with the old value in brackets. An unchanged
             ' value is shown once, in the old-value label.
-            If strRole = "1" Or strRole = "3" Or strRole = "5" Or strRole = "7" Then
+            If chrRole = "1" Or chrRole = "3" Or chrRole = "5" Or chrRole = "7" Then
                 ' Ghi log su kien
                 objTrace.InException = False
                 objTrace.AddMethodName("AdminChangeENVSettingConfirm - Page_Load()")
                 objTrace.AddStartDateTime(Now)
 
-                Dim intWebOldTimeout As String = CInt(Session(Resources.Resource.SessionWebOldTimeOut))
-                Dim intWebNewTimeout As String = CInt(Session(Resources.Resource.SessionWebNewTimeOut))
+                Dim strWebOldTimeout As String = CInt(Session(Resources.Resource.SessionWebOldTimeOut))
+                Dim strWebNewTimeout As String = CInt(Session(Resources.Resource.SessionWebNewTimeOut))
                 Dim strWebOldContact As String = CStr(Session(Resources.Resource.SessionWebContactName))
                 Dim strWebNewContact As String = CStr(Session(Resources.Resource.SessionWebNewContact))
-                objTrace.AddVariable("intWebOldTimeOut", intWebOldTimeout)
-                objTrace.AddVariable("intWebNewTimeOut", intWebNewTimeout)
+                objTrace.AddVariable("intWebOldTimeOut", strWebOldTimeout)
+                objTrace.AddVariable("intWebNewTimeOut", strWebNewTimeout)
                 objTrace.AddVariable("strWebOldContact", strWebOldContact)
                 objTrace.AddVariable("strWebNewContact", strWebNewContact)
-                If intWebOldTimeout <> intWebNewTimeout Then
-                    lblWebTimeout.Text = intWebNewTimeout
+                If strWebOldTimeout <> strWebNewTimeout Then
+                    lblWebTimeout.Text = strWebNewTimeout
                     lblWebTimeout.ForeColor = Color.Red
                     ' The bracketed old value is the raw session text, not the converted number.
                     lblOldWebTimeout.Text = "(" & Resources.Resource.BeforeChangeJapan & ": " & CStr(Session(Resources.Resource.SessionWebOldTimeOut)) & ")"
@@ -158,10 +158,10 @@ Public Class AdminSetENVConfirm
                     Dim oldResetType As Integer = sysSetting.LimitationResetType
 
                     If newEnabled = True Then
-                        ' strInterval holds the new reset date, not an interval. It is filled only
+                        ' strNewResetDate holds the new reset date. It is filled only
                         ' when the session value is longer than 10 characters, and otherwise stays
                         ' empty.
-                        If Session(Resources.Resource.SessionNewLimitationResetDateTime).ToString.Length > 10 Then strInterval = Session(Resources.Resource.SessionNewLimitationResetDateTime).ToString.Substring(0, 10)
+                        If Session(Resources.Resource.SessionNewLimitationResetDateTime).ToString.Length > 10 Then strNewResetDate = Session(Resources.Resource.SessionNewLimitationResetDateTime).ToString.Substring(0, 10)
                         strResetTime = Session(Resources.Resource.SessionNewLimitationResetTime).ToString
                         intResetInterval = CInt(Session(Resources.Resource.SessionNewLimitationResetInterval))
                         intResetType = CInt(Session(Resources.Resource.SessionNewLimitationResetType))
@@ -193,8 +193,8 @@ Public Class AdminSetENVConfirm
                     End If
 
                     If oldEnabled = True And newEnabled = True Then
-                        If oldResetDate <> strInterval Then
-                            lblDate.Text = strInterval
+                        If oldResetDate <> strNewResetDate Then
+                            lblDate.Text = strNewResetDate
                             lblDate.ForeColor = Color.Red
                             lblOldDate.Text = "(" & Resources.Resource.BeforeChangeJapan & ": " & oldResetDate.Replace("-", "/") & ")"
                         Else
@@ -261,7 +261,7 @@ Public Class AdminSetENVConfirm
                     End If
 
                     If oldEnabled = False And newEnabled = True Then
-                        lblDate.Text = strInterval
+                        lblDate.Text = strNewResetDate
                         lblDate.ForeColor = Color.Red
                         ' There was no previous schedule, so the brackets stay empty.
                         lblOldDate.Text = "(" & Resources.Resource.BeforeChangeJapan & ": )"
@@ -300,7 +300,7 @@ Public Class AdminSetENVConfirm
             ' The user sees only the generic message. The exception text goes to the event log.
             lblMsg.Text = objComm.ErrorException
             objTrace.InException = True
-            EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, CInt(4), ex.Message.ToString(), "Page_Load()", EventLogEntryType.Error, 5004)
+            EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 4, ex.Message.ToString(), "Page_Load()", EventLogEntryType.Error, 5004)
         End Try
         objTrace.AddEndDateTime(Now)
         objTrace.ExportMethodInfo()
@@ -348,10 +348,10 @@ Public Class AdminSetENVConfirm
             If SysSettingOperator.UpdateSysSetting(intNewWebTimeout, Replace(strNewWebContact, "'", "''"), Me.Session.SessionID.ToString) = True Then
                 ' Each event log entry is written only when its value actually changed.
                 If intOldWebTimeout <> intNewWebTimeout Then
-                    EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, CInt(1), "Previous TimeOut: " & intOldWebTimeout & ". New TimeOut: " & intNewWebTimeout & ". Changer: " & strUserName, "btnHai_Click()", EventLogEntryType.Information, 5209)
+                    EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, 1, "Previous TimeOut: " & intOldWebTimeout & ". New TimeOut: " & intNewWebTimeout & ". Changer: " & strUserName, "btnHai_Click()", EventLogEntryType.Information, 5209)
                 End If
                 If strOldWebContact <> strNewWebContact Then
-                    EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, CInt(2), "Previous WebContact: " & strOldWebContact & ". New WebContact: " & strNewWebContact & ". Changer: " & strUserName, "Application_Start()", EventLogEntryType.Information, 5209)
+                    EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, 2, "Previous WebContact: " & strOldWebContact & ". New WebContact: " & strNewWebContact & ". Changer: " & strUserName, "Application_Start()", EventLogEntryType.Information, 5209)
                 End If
                 ' A timeout of 0 is replaced by MaxMinuteInYear only for the session value. The
                 ' saved setting and the log keep 0.
@@ -386,7 +386,7 @@ Public Class AdminSetENVConfirm
                 SysSettingOperator.UpdateLOPSetting(newLimitationEnabled, newResetType, newResetTime, newResetDateTime, newResetDate1, newInterval, Session.SessionID, blnIsUpdateLimitation)
                 ' This entry is written on every save, whether or not any limitation value
                 ' changed.
-                EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, CInt(3), "LimitationEnabled: " & newLimitationEnabled & ". LimitationType: " & newResetType & ". LimitationTime: " & newResetTime & ". LimitationDateTime: " & newResetDateTime & ". LimitationDate1: " & newResetDate1 & ". LimitationInterval: " & newInterval, "btnHai_Click()", EventLogEntryType.Information, 5209)
+                EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5209, 3, "LimitationEnabled: " & newLimitationEnabled & ". LimitationType: " & newResetType & ". LimitationTime: " & newResetTime & ". LimitationDateTime: " & newResetDateTime & ". LimitationDate1: " & newResetDate1 & ". LimitationInterval: " & newInterval, "btnHai_Click()", EventLogEntryType.Information, 5209)
 
                 If ReadLimitationConfigFile.LOPKeyValue = True Then
 
@@ -430,15 +430,15 @@ Public Class AdminSetENVConfirm
             objTrace.InException = True
             objTrace.AddEndDateTime(Now)
             objTrace.ExportMethodInfo()
-            EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, CInt(5), ex.Message.ToString(), "btnHai_Click()", EventLogEntryType.Error, 5004)
+            EventLogOperator.WriteEntry(Resources.Resource.EventLogMessage5004, 5, ex.Message.ToString(), "btnHai_Click()", EventLogEntryType.Error, 5004)
         End Try
     End Sub
     ''' <summary>
     ''' Must accept the same roles as the check in Page_Load.
     ''' </summary>
     Private Function HasSettingRole() As Boolean
-        Dim strRole As Char = CChar(Session(Resources.Resource.SessionRoleName))
-        Return strRole = "1" Or strRole = "3" Or strRole = "5" Or strRole = "7"
+        Dim chrRole As Char = CChar(Session(Resources.Resource.SessionRoleName))
+        Return chrRole = "1" Or chrRole = "3" Or chrRole = "5" Or chrRole = "7"
     End Function
 
     Private Sub cmdHome_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdHome.ServerClick

@@ -36,12 +36,12 @@ Public Class ApproverHPage
 
             ' CChar keeps only the first character of the session value, so a stored "23" is
             ' compared as "2".
-            Dim sUserName As Char = CChar(Session(Resource.SessionRoleName))
+            Dim chrRole As Char = CChar(Session(Resource.SessionRoleName))
 
-            If CStr(sUserName) = "2" Or CStr(sUserName) = "3" Or CStr(sUserName) = "6" Or CStr(sUserName) = "7" Then
+            If CStr(chrRole) = "2" Or CStr(chrRole) = "3" Or CStr(chrRole) = "6" Or CStr(chrRole) = "7" Then
                 bRoleAllowed = True
-                Dim BVal As Boolean = ConfigFileManagement.ReadLimitationConfigFile.LUPKeyValue
-                If BVal = True Then
+                Dim blnLUP As Boolean = ConfigFileManagement.ReadLimitationConfigFile.LUPKeyValue
+                If blnLUP = True Then
                     hlManagePrinter.Visible = True
                 Else
                     hlManagePrinter.Visible = False

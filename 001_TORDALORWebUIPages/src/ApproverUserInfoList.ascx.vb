@@ -79,7 +79,7 @@ Public Class ApproverUserInfoList
             Dim sessionSortAD1 As String = Resource.SessionSortAD1
             Dim sessionSortAD2 As String = Resource.SessionSortAD2
             Dim sessionSortAD3 As String = Resource.SessionSortAD3
-            Dim sbJS As String = ""
+            Dim strAreaHtml As String = ""
             Dim strGroupCode As String = ""
             Dim isGroupCheck As Byte = 0
             Dim intCnt As Integer = 0
@@ -219,50 +219,50 @@ Public Class ApproverUserInfoList
                 ' group, user and approver marks. The widths 20, 40 and 40 add up to 100%. The
                 ' codes act as flags: 4 marks group, 2 marks user and 1 marks approver, so 5 marks
                 ' group and approver. Any other value leaves all three cells blank.
-                sbJS = "<table border='0' cellpadding='0' cellspacing='0' style='border-collapse: collapse' bordercolor='#DCDCDC' width='100%'><tr style='font-family:MS UI Gothic; font-size:x-small'>"
+                strAreaHtml = "<table border='0' cellpadding='0' cellspacing='0' style='border-collapse: collapse' bordercolor='#DCDCDC' width='100%'><tr style='font-family:MS UI Gothic; font-size:x-small'>"
                 Select Case chrUseArea
                     Case "1"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
 
                     Case "2"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
 
                     Case "3"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
 
                     Case "4"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
 
                     Case "5"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
                     Case "6"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
                     Case "7"
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "○" & "&nbsp;" & "</td>"
                     Case Else
                         'Initial Variable Value
-                        sbJS += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
-                        sbJS += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-right-style: solid; border-right-width: 1; width:" & CStr(intGWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; border-right-style: solid; border-right-width: 1; width:" & CStr(intUWidth) & "%'>" & "&nbsp;" & "</td>"
+                        strAreaHtml += "<td align='center' style='border-left-style: solid; border-left-width: 1; width:" & CStr(intAWidth) & "%'>" & "&nbsp;" & "</td>"
 
                 End Select
 
-                sbJS += "</tr></table>"
-                dgApproverUserList.Items(intCnt).Cells(2).Text = sbJS
+                strAreaHtml += "</tr></table>"
+                dgApproverUserList.Items(intCnt).Cells(2).Text = strAreaHtml
                 'dgApproveUserList タイトル表示部
                 If strGroupCode <> dgApproverUserList.Items(intCnt).Cells(0).Text.Trim Then
                     strGroupCode = dgApproverUserList.Items(intCnt).Cells(0).Text

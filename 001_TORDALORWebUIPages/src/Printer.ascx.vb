@@ -300,7 +300,7 @@ Public Class UI_PageModules_Admin_Printer
                     Dim pageNum As Integer = dgPrinter.CurrentPageIndex
                     ' With page index 2, PageSize 10 and 25 printers, this gives "21-25"; with no
                     ' printers it gives "0-0".
-                    Dim startNum As Integer = CType(pageNum.ToString(), Integer) * dgPrinter.PageSize
+                    Dim startNum As Integer = pageNum * dgPrinter.PageSize
                     Dim endNum As Integer = startNum + dgPrinter.PageSize
                     If intTotalPrinters > 0 Then
                         startNum = startNum + 1
@@ -308,7 +308,7 @@ Public Class UI_PageModules_Admin_Printer
                     If endNum > intTotalPrinters Then endNum = intTotalPrinters
 
 
-                    cell.Text += Resources.Resource.FromInJapanese + startNum.ToString + "-" + endNum.ToString.ToString + Resources.Resource.ToInJapanese
+                    cell.Text += Resources.Resource.FromInJapanese + startNum.ToString + "-" + endNum.ToString + Resources.Resource.ToInJapanese
 
                     If dgPrinter.Columns.Count > 1 Then
                         e.Item.Controls.AddAt(0, cell)
