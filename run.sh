@@ -3,7 +3,7 @@
 set -uo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 run="${RUN_DIR:-$here/.run}"
-site="$here/001_TORDALORWebUIPages/src"
+site="$here/TORDALORWebUIPages/src"
 export PG_PORT=${PG_PORT:-5433} WEB_PORT=${WEB_PORT:-8080} FCGI_PORT=${FCGI_PORT:-9000}
 export TORDALOR_DB_PORT=$PG_PORT TORDALOR_URL=${TORDALOR_URL:-http://127.0.0.1:$WEB_PORT/}
 export MONO_IOMAP=all MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$run/registry}" MONO_EVENTLOG_TYPE="local:$run/eventlog"
@@ -13,7 +13,7 @@ build() {
   [ -f "$here/node_modules/blueimp-md5/js/md5.min.js" ] || (cd "$here" && npm install --no-audit --no-fund >/dev/null) || return 1
   mkdir -p "$site/Scripts" && cp "$here/node_modules/blueimp-md5/js/md5.min.js" "$site/Scripts/" &&
   dotnet build "$site/TORDALORWebUIPages.vbproj" -nologo -v q &&
-  dotnet build "$here/002_FixPack1Common/src/FixPack1Common.vbproj" -nologo -v q
+  dotnet build "$here/FixPack1Common/src/FixPack1Common.vbproj" -nologo -v q
 }
 
 start_db() {
@@ -98,11 +98,11 @@ case "${1:-}" in
     exit $rc ;;
   fixpack)
     # Needs in Mono's registry (HKLM): SOFTWARE\IBM\DB2 Version 8 or 9, the key SOFTWARE\Microsoft\InetStp,
-    # SOFTWARE\IBM\ISecServer InstallPath = the server folder; and 002_FixPack1Common/bin/FixPack (see README).
-    dotnet build "$here/002_FixPack1Common/src/FixPack1Common.vbproj" -nologo -v q || exit 1
+    # SOFTWARE\IBM\ISecServer InstallPath = the server folder; and FixPack1Common/bin/FixPack (see README).
+    dotnet build "$here/FixPack1Common/src/FixPack1Common.vbproj" -nologo -v q || exit 1
     export PATH="$here/stubs:$PATH" ISEC_IISRESET_LOG="${ISEC_IISRESET_LOG:-$run/iisreset.log}"
     mkdir -p "$MONO_REGISTRY_PATH"
-    exe="$here/002_FixPack1Common/bin/FixPack1Common.exe"
+    exe="$here/FixPack1Common/bin/FixPack1Common.exe"
     if [ -n "${DISPLAY:-}" ]; then mono "$exe"; else xvfb-run -a mono "$exe"; fi ;;
   *) echo "usage: bash run.sh install|start|stop|test|fixpack" >&2; exit 2 ;;
 esac

@@ -113,7 +113,7 @@ End Module
 
 ''' <summary>The site's switches: its two CFG files, read when the application starts, and its run mode in the registry.</summary>
 Public Module SiteConfig
-    Public ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../001_TORDALORWebUIPages/src"))
+    Public ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../TORDALORWebUIPages/src"))
 
     ''' <summary>Sets KEY=VALUE lines in IBMISSVR.CFG / IBMISLIS.CFG, then restarts the application so that it reads them.</summary>
     Public Sub Configure(ParamArray settings() As String)
