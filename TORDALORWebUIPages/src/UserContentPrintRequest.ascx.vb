@@ -12,24 +12,24 @@ Public Class UI_PageModules_NormalUser_UserContentPrintRequest
   '             2. cancel pressed from "self"  </Summary>
   Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     Try
-      Dim xRoleName As Char = Session.Item(Resources.Resource.SessionRoleName)
-      Select Case xRoleName
+      Dim chrRole As Char = Session.Item(Resources.Resource.SessionRoleName)
+      Select Case chrRole
         Case "4", "5", "6", "7"
           'Routing
-          Dim xJobID As Integer = Me.Request.QueryString(Resources.Resource.ContentPrintRequestJobID)
+          Dim intJobID As Integer = Me.Request.QueryString(Resources.Resource.ContentPrintRequestJobID)
           ' Page type 1 or 2 hands the job to another request page. These redirects end the
           ' response, unlike the pid=1 one.
           If (Session(Resources.Resource.SessionPageTypeID) = 1) Then
-            Me.Response.Redirect("default.aspx?pid=622" & "&JobID=" & xJobID)
+            Me.Response.Redirect("default.aspx?pid=622" & "&JobID=" & intJobID)
           ElseIf (Session(Resources.Resource.SessionPageTypeID) = 2) Then
-            Me.Response.Redirect("default.aspx?pid=512" & "&JobID=" & xJobID)
+            Me.Response.Redirect("default.aspx?pid=512" & "&JobID=" & intJobID)
           Else
             ' Resetting to 4 makes later loads render here until the page type is set to 1 or 2
             ' again.
             Session(Resources.Resource.SessionPageTypeID) = 4
-            Dim xPathOfControl As String
-            xPathOfControl = Resources.Resource.PathOfContentPrintRequest()
-            Dim ctl As Control = LoadControl(xPathOfControl)
+            Dim strPathOfControl As String
+            strPathOfControl = Resources.Resource.PathOfContentPrintRequest()
+            Dim ctl As Control = LoadControl(strPathOfControl)
             Me.Controls.Add(ctl)
           End If
         Case Else
